@@ -1,0 +1,55 @@
+Partial Class Gutemberg
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents TS As System.Windows.Forms.ToolStrip
+    Friend WithEvents TSPrint As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TSPrintChoice As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSModify As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TS_Redir As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSTableList As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSModifyView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSSendByMail As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TSAddSendMail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripButton5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSExport As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TSExportXLS As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSExportDOC As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSExportHTM As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSTree As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSRefresh As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents ActualiserRechargerLaStructureToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ActualiserToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSPrevious As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TSFirstPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSPageNumber1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSNext As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TSLastPage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSPageNumber2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TSFind As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TSZoom As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TSZoomL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSZoomH As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TSPDFA As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Tp As System.Windows.Forms.ToolTip
+    Friend WithEvents Cmnu As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents CMnu_Print As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Cmnu_Width As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cmnu_Height As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Cmnu_Mail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cmnu_AddMail As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents CMnu_Search As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cmnu_Refresh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Cmnu_PDF As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cmnu_Excel As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Cmnu_Word As System.Windows.Forms.ToolStripMenuItem
+End Class
