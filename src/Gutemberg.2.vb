@@ -14,7 +14,6 @@ Partial Public Class Gutemberg
 
 
     Private _Rps As New Hashtable
-    Public Property Pold As PolyData.PolyData
     Private Rep As New Hashtable
 
 

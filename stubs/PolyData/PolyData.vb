@@ -1,0 +1,4 @@
+Namespace PolyData
+    Public Class PolyData
+    End Class
+End Namespace
