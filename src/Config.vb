@@ -50,7 +50,7 @@ Public Class Config
         End If
     End Sub
 
-	Public Sub Loaddata(ByVal Lg As Guid, ByVal B As Guid)
+	Public Sub Loaddata(ByVal Lg As Guid, Optional ByVal B As Guid = Nothing)
 		_Lg = Lg
 		_B = B
         ' An empty requirement Guid means an order line. The result picks both the _CONFIGURE

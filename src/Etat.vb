@@ -381,6 +381,18 @@ Public Class Etat
         Return Dr
     End Function
 
+    ''' <summary>
+    ''' Full path of a report name under the "chemin_etat" folder; Nothing gives the folder itself
+    ''' (lowercased, as Button1_Click compares it with a lowercased file name), and a name that is
+    ''' already a full path is kept.
+    ''' </summary>
+    Private Function GetFilename(ByVal Name As String) As String
+        Dim Folder As String = Me._Pold.GetParameter("chemin_etat", "").ToString.ToLower
+        If Name = "" Then Return Folder
+        If IO.Path.IsPathRooted(Name) Then Return Name
+        Return Folder & "\" & Name
+    End Function
+
     Private Sub LoadReportParam()
         Cursor.Current = Cursors.WaitCursor
         Dim Rd As New CrystalDecisions.CrystalReports.Engine.ReportDocument

@@ -420,13 +420,13 @@ Partial Public Class Gutemberg
                             End If
                             If TmpValue.GetType.ToString = "System.String" Then
                                 ' USER_NAME() stands for the current database user.
-                                If TmpValue.ToString.ToUpper = "USER_NAME()" Then TmpValue = Samarkand._Pold.User
+                                If TmpValue.ToString.ToUpper = "USER_NAME()" Then TmpValue = _Pold.User
                                 ' Answered is True only for values typed or picked by the user, so
                                 ' a user answer is never evaluated as GETDATE() or run as a query.
                                 If Not Answered AndAlso TmpValue.ToString.ToUpper.StartsWith("GETDATE()") Then
                                     ' The server evaluates the expression, e.g. "GETDATE()+1" runs
                                     ' "SELECT GETDATE()+1".
-                                    TmpValue = Samarkand._Pold.GetDataScalar("SELECT " + TmpValue)
+                                    TmpValue = _Pold.GetDataScalar("SELECT " + TmpValue)
                                 End If
                                 ' Any value containing "SELECT " in any case is run as a query
                                 ' after _Pols.GetValue substitutes its variables; a substitution

@@ -230,7 +230,7 @@ Partial Public Class Gutemberg
                         Dr("EVENEMENT") = Guid.NewGuid
                         Dr("MESSAGE") = _ReportName
                         Dt.Rows.Add(Dr)
-                        Samarkand._Pold.SaveDatarow(Dr)
+                        _Pold.SaveDatarow(Dr)
                     Next
                 Catch Ex As Exception
                     GlobalFunctions.PolyMessage(Ex.Message)

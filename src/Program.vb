@@ -14,7 +14,7 @@ Module Program
         AddHandler Application.ThreadException, AddressOf Sequoia_HandledException
         AddHandler AppDomain.CurrentDomain.UnhandledException, AddressOf Sequoia_UnhandledException
         Try
-            Skd = New Samarkand
+            Skd = Samarkand
             Application.Run(Skd)
         Catch ex As Exception
             ' Errors from the running form mostly reach Sequoia_HandledException instead, so this

@@ -489,7 +489,7 @@ Public Class Samarkand
     End Sub
 
 
-    Public Sub ExecutePersoDLL(IdAction As String, ByRef NewValue As Object, TypeAction As String, Dr As DataRow)
+    Public Sub ExecutePersoDLL(IdAction As String, ByRef NewValue As Object, TypeAction As String, Dr As DataRow, Optional ByRef Err As Boolean = False, Optional Cfg As Config = Nothing)
         If TPerso Is Nothing Then Return
         Dim Isoca = TPerso.InvokeMember("New", BindingFlags.CreateInstance, Nothing, Nothing, Nothing)
 
@@ -502,6 +502,8 @@ Public Class Samarkand
                     Isoca.BeforeFieldValidating(IdAction, NewValue, Dr, GlobalFunctions.Pols.CurrentPol.DontSaveNewValue)
                 Case "FieldValidating"
                     Isoca.FieldValidating(IdAction, NewValue, Dr, GlobalFunctions.Pols.CurrentPol.DontSaveNewValue)
+                Case Else
+                    Isoca.Config(IdAction, NewValue, Dr, Err, Cfg)
             End Select
             Isoca = Nothing
         Catch ex As Exception
