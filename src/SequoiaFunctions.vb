@@ -2,7 +2,7 @@
 ''' The program's own functions that a "Séquoia function" action runs by name (public Sq_ methods,
 ''' listed by ParamSequoiaFunction), with the values saved for that action.
 ''' </summary>
-Public Class SequoiaFunctions
+Partial Public Class SequoiaFunctions
     Private _Pold As PolyData.PolyData
 
     Public Sub New(Pold As PolyData.PolyData)
