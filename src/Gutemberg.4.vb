@@ -56,6 +56,7 @@ Partial Public Class Gutemberg
             Exit Sub
         End If
         For Each DtRw As DataRow In Dt.Rows
+            Param_Sup = ""
             ' Collection keys must be unique and Add throws on an existing key, so the old link
             ' list is removed before the rebuilt one is added.
             Sl.Remove("ParamLink")

@@ -35,7 +35,7 @@ Partial Public Class Gutemberg
     ''' first table differs from the target or Force is set. The early exits leave the status text
     ''' and wait cursor as they are.
     ''' </summary>
-    Public Function RedirReport(ByRef Rp As ReportDocument, ByRef SaveReport As Boolean, ByVal User As Boolean, ByVal ConnectionString As String, ByVal Force As Boolean) As Boolean
+    Public Function RedirReport(ByRef Rp As ReportDocument, Optional ByRef SaveReport As Boolean = False, Optional ByVal User As Boolean = False, Optional ByVal ConnectionString As String = "", Optional ByVal Force As Boolean = False) As Boolean
 
         ' This local hides the _Pold field, so the field is neither read nor changed here.
         Dim _Pold As PolyData.PolyData = New PolyData.PolyData(ConnectionString)
@@ -130,8 +130,8 @@ Partial Public Class Gutemberg
             Rp.SaveAs(Rp.FilePath.Replace(".rpt", "_Sv.rpt"), ReportFileFormat.CrystalReport)
             Rp.Close()
 
-            File.Copy(S.Replace(".rpt", "_sv.rpt"), S, True)
-            File.Delete(S.Replace(".rpt", "_sv.rpt"))
+            File.Copy(S.Replace(".rpt", "_Sv.rpt"), S, True)
+            File.Delete(S.Replace(".rpt", "_Sv.rpt"))
             ' Load gives a fresh document, so the logon is applied again after reloading.
             Rp.Load(S)
             Dim I As Integer
@@ -273,9 +273,9 @@ Partial Public Class Gutemberg
                         If Bmp IsNot Nothing Then
                             ' ConvertImage takes a file name, so the bitmap goes through a file in
                             ' the startup folder, read back at 150 dpi.
-                            Bmp.Save(Application.StartupPath & "\CB2D.Bmp")
+                            Bmp.Save(IO.Path.Combine(Application.StartupPath, "CB2D.Bmp"))
 
-                            Im = ConvertImage(Application.StartupPath & "\CB2D.BMP", 0, 0, "", 150, 150)
+                            Im = ConvertImage(IO.Path.Combine(Application.StartupPath, "CB2D.Bmp"), 0, 0, "", 150, 150)
 
                             N_R.Item("IMAGE") = Im
                             Bmp.Dispose()

@@ -26,7 +26,7 @@ Public Class Samarkand
         CheckForIllegalCrossThreadCalls = False
         GlobalFunctions.SequoiaForm = Me
 
-        GlobalFunctions.Pold = New PolyData(Nothing)
+        GlobalFunctions.Pold = New PolyData.PolyData(Nothing)
         Task.Run(Sub()
                      GlobalFunctions.Pold.ExecuteQuery("EXEC AutoStart")
                  End Sub)
@@ -274,6 +274,7 @@ Public Class Samarkand
         If P.CurrentDt.TableName.ToUpper = "NOMENCLATURE" Then
             If P.CurrentCell.FieldNameWithoutAccodance.ToString.ToUpper = "COMPOSANT" Then
                 If P.CurrentDr.Table.Columns.Contains("__ArboView") Then
+                    P.CurrentDr.Item("COMPOSANT") = NewValue
                     If Isnull(P.CurrentDr.Item("ARTICLE"), "") = "" Then P.CurrentDr.Item("ARTICLE") = P.Pol.ParentPolymorphe.CurrentDr.Item(P.Pol.Link.Split("¶")(0))
                     If P.CurrentDr.RowState = DataRowState.Detached Then P.CurrentDt.Rows.Add(P.CurrentDr)
                     If IsDBNull(P.CurrentDr.Item("SOUS_ORDRE")) Then P.CurrentDr.Item("SOUS_ORDRE") = Isnull(GlobalFunctions.Pold.GetDataScalar("SELECT MAX(SOUS_ORDRE) FROM NOMENCLATURE WHERE ARTICLE = '" & P.CurrentDr.Item("ARTICLE").ToString.Replace("'", "''") & "'"), 0) + 1
@@ -347,7 +348,7 @@ Public Class Samarkand
         Select Case P.Pol.TableMain
             Case "NOMENCLATURE"
 
-                If GlobalFunctions.Pold.GetDataScalar("SELECT NAME FROM dbo.sysobjects WHERE NAME = 'DragDrop_Nomenclature'").ToString.ToLower = "dragdrop_nomenclature" Then
+                If Isnull(GlobalFunctions.Pold.GetDataScalar("SELECT NAME FROM dbo.sysobjects WHERE NAME = 'DragDrop_Nomenclature'"), "").ToString.ToLower = "dragdrop_nomenclature" Then
 
                     Dim idDest As Guid
                     Dim id = If(TargetDestination <= 2, 0, MoveDatarows.Count - 1)
@@ -376,7 +377,7 @@ Public Class Samarkand
 
             Case "LG_GLOBALE"
 
-                If GlobalFunctions.Pold.GetDataScalar("SELECT NAME FROM dbo.sysobjects WHERE NAME = 'DragDrop_LG_GLOBALE'").ToString.ToLower = "dragdrop_lg_globale" Then
+                If Isnull(GlobalFunctions.Pold.GetDataScalar("SELECT NAME FROM dbo.sysobjects WHERE NAME = 'DragDrop_LG_GLOBALE'"), "").ToString.ToLower = "dragdrop_lg_globale" Then
 
                     Dim id = If(TargetDestination <= 2, 0, MoveDatarows.Count - 1)
                     Dim idn = If(TargetDestination <= 2, MoveDatarows.Count - 1, 0)

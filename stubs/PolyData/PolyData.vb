@@ -69,6 +69,12 @@ Namespace PolyData
         Private Function Open() As NpgsqlConnection
             Dim Cn As New NpgsqlConnection(_Cs)
             Cn.Open()
+            ' Dates written as text in the program's culture are read in its day/month order.
+            If Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern.ToLower.StartsWith("d") Then
+                Using Cmd As New NpgsqlCommand("SET DateStyle = 'ISO, DMY'", Cn)
+                    Cmd.ExecuteNonQuery()
+                End Using
+            End If
             Return Cn
         End Function
 
@@ -79,10 +85,13 @@ Namespace PolyData
         ''' </summary>
         Public Function GetDataQuery(Query As String, Optional TableName As String = Nothing, Optional ShowError As Boolean = True,
                                      Optional WithSchema As Boolean = False, Optional NothingIfEmpty As Boolean = False,
-                                     Optional Dt As DataTable = Nothing) As DataTable
+                                     Optional Dt As DataTable = Nothing, Optional Values() As Object = Nothing) As DataTable
             Try
                 Dim Result As New DataTable
                 Using Cn = Open(), Da As New NpgsqlDataAdapter(TSql(Query), Cn)
+                    For Each Value In If(Values, {})
+                        Da.SelectCommand.Parameters.AddWithValue("p" & Da.SelectCommand.Parameters.Count, If(Value, DBNull.Value))
+                    Next
                     Da.Fill(Result)
                 End Using
                 For Each C As DataColumn In Result.Columns
@@ -254,6 +263,8 @@ Namespace PolyData
 
         ''' <summary>Gives a database user the use of the schema: reading and writing every table.</summary>
         Public Sub AuthorizationForUser(UserName As String)
+            ' A plain name folds to lower case, as the [name] of CREATE USER does.
+            If Regex.IsMatch(UserName, "^\w+$") Then UserName = UserName.ToLower
             Dim U As String = """" & UserName.Replace("""", """""") & """"
             Using Cn = Open(), Cmd As New NpgsqlCommand("GRANT SELECT, INSERT, UPDATE, DELETE ON ALL TABLES IN SCHEMA public TO " & U, Cn)
                 Cmd.ExecuteNonQuery()
@@ -320,6 +331,8 @@ Namespace PolyData
                                                               Dim N = M.Groups(1).Value.Replace("]]", "]")
                                                               Return If(Regex.IsMatch(N, "^\w+$"), N, """" & N.Replace("""", """""") & """")
                                                           End Function)
+            ' ALTER VIEW → CREATE OR REPLACE VIEW
+            S = Regex.Replace(S, "^\s*ALTER\s+VIEW\b", "CREATE OR REPLACE VIEW", O)
             ' dbo.name, sysobjects
             S = Regex.Replace(S, "\bdbo\.", "", O)
             S = Regex.Replace(S, "\bsysobjects\b", "dbo.sysobjects", O)

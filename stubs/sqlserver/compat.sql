@@ -67,6 +67,12 @@ CREATE VIEW sys.schemas AS
     SELECT n.nspname::citext AS name, n.nspowner::integer AS principal_id
     FROM pg_namespace n;
 
+-- sys.sql_modules: the text of each view of the schema public, as CREATE VIEW.
+CREATE VIEW sys.sql_modules AS
+    SELECT c.oid::integer AS object_id, 'CREATE VIEW ' || c.relname || ' AS ' || pg_get_viewdef(c.oid) AS definition
+    FROM pg_class c
+    WHERE c.relnamespace = 'public'::regnamespace AND c.relkind = 'v';
+
 -- As SQL Server's catalogue views, readable by every user.
 GRANT USAGE ON SCHEMA dbo, sys TO PUBLIC;
-GRANT SELECT ON dbo.sysobjects, sys.schemas TO PUBLIC;
+GRANT SELECT ON dbo.sysobjects, sys.schemas, sys.sql_modules TO PUBLIC;

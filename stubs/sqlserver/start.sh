@@ -1,17 +1,17 @@
 #!/bin/bash
 # Stand-in for SQL Server, written for Séquoia: a private PostgreSQL 15 cluster on 127.0.0.1:54329.
 #
-#   start.sh DATADIR [--reset]
+#   start.sh DATADIR [--reset [BASE]]
 #
 # Creates the cluster under DATADIR when it is missing (trust authentication, TCP on 127.0.0.1 only),
 # starts it unless it (or another cluster on that port) already runs, then creates the databases SQPX_DEMO (the program's) and SQPX_TEST
 # (the tests') when missing: each is owned by the role "sequoia" (the role PolyData uses for an
 # integrated-security connection, so user_name() says 'dbo' there) and gets compat.sql (the T-SQL
 # compatibility objects) and then every db/*.sql of the repository, in file-name order.
-# --reset drops both databases first, so that the schema is loaded anew.
+# --reset drops both databases (or only BASE) first, so that the schema is loaded anew.
 # Run as root, the server runs as the OS user postgres (DATADIR is given to it). stop.sh DATADIR stops it.
 set -e
-DATA=${1:?usage: start.sh DATADIR [--reset]}
+DATA=${1:?usage: start.sh DATADIR [--reset [BASE]]}
 BIN=/usr/lib/postgresql/15/bin
 PORT=54329
 HERE=$(cd "$(dirname "$0")" && pwd)
@@ -52,7 +52,7 @@ load() {
     done
 }
 for DB in SQPX_DEMO SQPX_TEST; do
-    if [ "$2" = "--reset" ]; then
+    if [ "${2:-}" = "--reset" ] && [ -z "${3:-}" -o "${3:-}" = "$DB" ]; then
         $PSQL -U postgres -d postgres -c "DROP DATABASE IF EXISTS \"$DB\" WITH (FORCE)"
     fi
     if ! $PSQL -U postgres -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname = '$DB'" | grep -q 1; then

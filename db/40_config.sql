@@ -1,0 +1,59 @@
+-- Product configurator (Config, CodeEditor), PostgreSQL form: the questions a need gets, the screen of
+-- the questions, the menu of the configuration starts and a demo. The questions of a new order line
+-- (trigger LG_GLOBALE_QUESTIONS) are in db/50_besoin.sql.
+
+-- A need gets the questions of its component, answered as its order line answered them.
+CREATE FUNCTION BESOIN_QUESTIONS() RETURNS trigger LANGUAGE plpgsql AS $$
+BEGIN
+    INSERT INTO BESOIN_CONFIGURE (BESOIN, VARIABLE, LG_GLOBALE, VALEUR, ID_CONFIGURABLE, GROUPE, ORDRE, COMMENTAIRE)
+    SELECT NEW.BESOIN, C.VARIABLE, NEW.LG_GLOBALE, L.VALEUR, C.ID, C.GROUPE, C.ORDRE, C.COMMENTAIRE
+    FROM ARTICLE_CONFIGURABLE C
+    LEFT OUTER JOIN LG_GLOBALE_CONFIGURE L ON L.LG_GLOBALE = NEW.LG_GLOBALE AND L.VARIABLE = C.VARIABLE
+    WHERE C.ARTICLE = NEW.COMPOSANT
+    ON CONFLICT DO NOTHING;
+    RETURN NULL;
+END $$;
+CREATE TRIGGER BESOIN_QUESTIONS AFTER INSERT ON BESOIN FOR EACH ROW EXECUTE FUNCTION BESOIN_QUESTIONS();
+
+INSERT INTO POLYMORPHE3 (ID, LIBELLE, TABLE_MAIN, FILTRE, TRI, ID_PARENT, LIEN) VALUES
+    ('ARTICLE_CONFIGURABLE', 'Questions des articles', 'ARTICLE_CONFIGURABLE', NULL, 'ARTICLE, GROUPE, ORDRE', NULL, NULL);
+INSERT INTO SYS_ACTION2 (ID, ID_PARENT, LIBELLE, TYPE, ORDRE) VALUES
+    ('c4000000-0000-0000-0000-000000000001', NULL, 'Configuration', 'Menu', 40),
+    ('c4000000-0000-0000-0000-000000000002', 'c4000000-0000-0000-0000-000000000001', 'Questions des articles', 'Polymorphe', 10),
+    ('c4000000-0000-0000-0000-000000000003', 'c4000000-0000-0000-0000-000000000001', 'Configurer la ligne ou le besoin', 'Fonction Séquoia', 20),
+    ('c4000000-0000-0000-0000-000000000004', 'c4000000-0000-0000-0000-000000000001', 'Éditer la formule', 'Fonction Séquoia', 30);
+INSERT INTO SYS_ACTION_PARAM2 (ID_ACTION, PARAMETRE, VALEUR) VALUES
+    ('c4000000-0000-0000-0000-000000000002', 'Id', 'ARTICLE_CONFIGURABLE'),
+    ('c4000000-0000-0000-0000-000000000003', 'Id', 'Sq_Config'),
+    ('c4000000-0000-0000-0000-000000000004', 'Id', 'Sq_Formule');
+
+-- Demo: a made-to-measure bicycle. Its frame size must be given; its use is picked from a list
+-- (SYS_LISTE) and its saddle from the saddles the article lists (ARTICLE_LISTE); the rear rack,
+-- offered unless the bicycle is for the road, brings the rack's own questions when ticked; more than
+-- 21 speeds fails the test. One order line asks them, unanswered.
+INSERT INTO ARTICLE (ARTICLE, DESIGNATION, TYPE, FAMILLE, UNITE_STOCK, COEFF_PERTE, STOCK_MINI) VALUES
+    ('VELO_MESURE', 'Vélo sur mesure', 'Produit fini', 'CYCLE', 'U', 1, 0),
+    ('PORTE_BAGAGES', 'Porte-bagages arrière', 'Sous-ensemble', 'CYCLE', 'U', 1, 0),
+    ('SELLE', 'Selles', 'Sous-ensemble', 'CYCLE', 'U', 1, 0),
+    ('SELLE_CONFORT', 'Selle confort gel', 'Sous-ensemble', 'CYCLE', 'U', 1, 0),
+    ('SELLE_SPORT', 'Selle sport carbone', 'Sous-ensemble', 'CYCLE', 'U', 1, 0);
+INSERT INTO ARTICLE_LISTE (ARTICLE, LISTE) VALUES ('SELLE', 'SELLE_CONFORT'), ('SELLE', 'SELLE_SPORT');
+INSERT INTO SYS_LISTE (SYS_LISTE, VALEUR, CODIFICATION_TEXTE) VALUES
+    ('USAGE', 'VILLE', 'Ville'), ('USAGE', 'ROUTE', 'Route'), ('USAGE', 'VTT', 'Tout terrain');
+INSERT INTO ARTICLE_CONFIGURABLE (ARTICLE, VARIABLE, GROUPE, ORDRE, COMMENTAIRE, TYPE, VALEUR, DEFAUT, OBLIGATOIRE, LIMITER_LISTE, TEST, MESSAGE_TEST, VISIBLE) VALUES
+    ('VELO_MESURE', 'TAILLE', 'Cadre', 1, 'Taille du cadre (cm)', 'Valeur', NULL, NULL, 1, 0, NULL, NULL, NULL),
+    ('VELO_MESURE', 'USAGE', 'Cadre', 2, 'Usage du vélo', 'Liste', 'SELECT VALEUR ''Code'', CODIFICATION_TEXTE ''Usage'' FROM SYS_LISTE WHERE SYS_LISTE = ''USAGE''', NULL, 0, 1, NULL, NULL, NULL),
+    ('VELO_MESURE', 'SELLE', 'Cadre', 3, 'Selle', 'Liste', 'SELLE', NULL, 0, 1, NULL, NULL, NULL),
+    ('VELO_MESURE', 'PORTE_BAGAGES', 'Équipement', 1, 'Porte-bagages arrière', 'Choix', 'PORTE_BAGAGES', 'Non', 0, 0, NULL, NULL, '"{CF_USAGE}" <> "ROUTE"'),
+    ('VELO_MESURE', 'NB_VITESSES', 'Équipement', 2, 'Nombre de vitesses', 'Valeur', NULL, NULL, 0, 0, 'Val("{CF_NB_VITESSES}") <= 21', 'Le dérailleur propose au plus 21 vitesses.', NULL),
+    ('PORTE_BAGAGES', 'CHARGE', NULL, 1, 'Charge maximale (kg)', 'Valeur', NULL, '25', 0, 0, NULL, NULL, NULL),
+    ('PORTE_BAGAGES', 'SACOCHES', NULL, 2, 'Avec sacoches', 'Choix', NULL, 'False', 0, 0, NULL, NULL, NULL);
+INSERT INTO FORMULE (ID, FORMULE) VALUES ('DEMI_TAILLE', '{CF_TAILLE} / 2');
+INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, TIERS, REF_INTERNE, DESIGNATION_AD1, DEVISE, DATE_LIVRAISON_SOUHAITEE, CREATEUR, DATE_CREATION, BLOQUE) VALUES
+    ('c4000000-0000-4000-8000-000000000001', 'Commande', 'DURAND', 'CC00040', 'Cycles Durand', 'EUR', '2030-07-15', 'dbo', '2030-06-01', 0);
+INSERT INTO LG_GLOBALE (LG_GLOBALE, ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK, NOMBRE_BRUT_SP, BESOIN_BRUT_SP, A_CALCULER, BLOQUE) VALUES
+    ('c4000000-0000-4000-8000-000000000011', 'c4000000-0000-4000-8000-000000000001', 1, 'VELO_MESURE', 'MAG', 1, 1, 1, 1, 0);
+INSERT INTO LG_GLOBALE_CONFIGURE (LG_GLOBALE, VARIABLE, ID_CONFIGURABLE, GROUPE, ORDRE, COMMENTAIRE)
+SELECT 'c4000000-0000-4000-8000-000000000011', VARIABLE, ID, GROUPE, ORDRE, COMMENTAIRE
+FROM ARTICLE_CONFIGURABLE WHERE ARTICLE = 'VELO_MESURE'
+ON CONFLICT DO NOTHING;

@@ -1,0 +1,194 @@
+' Stand-in for the maker's PolyGrid (the grid of a data screen), a DataGridView over the screen's
+' table, written from its callers in src/ (Samarkand's handlers and drag-and-drop code).
+Namespace PolymorpheRévolution
+    Public Class PolyGrid
+        Inherits UserControl
+
+        Public WithEvents Dg As DataGridView
+        Public Pol As Polymorphe
+        Public SelectedZones As New List(Of Rectangle)
+        Friend Event CurrentRowChanged()
+        Private _Dt As DataTable
+        Private _OldValue As Object
+        Private _DragRows As List(Of DataRow)
+        Private _DragStart As Point
+
+        Public Sub New()
+            Dg = New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToDeleteRows = False, .AllowDrop = True,
+                .SelectionMode = DataGridViewSelectionMode.RowHeaderSelect}
+            Controls.Add(Dg)
+        End Sub
+
+        Public Property CurrentDt As DataTable
+            Get
+                Return _Dt
+            End Get
+            Set(value As DataTable)
+                _Dt = value
+                Dg.DataSource = value
+                For Each C As DataGridViewColumn In Dg.Columns
+                    C.Visible = Not C.DataPropertyName.StartsWith("__")
+                Next
+            End Set
+        End Property
+
+        Public ReadOnly Property CurrentDr As DataRow
+            Get
+                If Dg.CurrentRow Is Nothing Then Return Nothing
+                Dim V = TryCast(Dg.CurrentRow.DataBoundItem, DataRowView)
+                Return If(V Is Nothing, Nothing, V.Row)
+            End Get
+        End Property
+
+        Public Property CurrentCell As PolyCell
+            Get
+                If Dg.CurrentCell Is Nothing Then Return Nothing
+                Return Polymorphe3.GlobalPolymorphe.GetCellByRowColum(Me, Dg.CurrentCell.RowIndex, Dg.CurrentCell.ColumnIndex)
+            End Get
+            Set(value As PolyCell)
+                If value Is Nothing OrElse Dg.RowCount = 0 OrElse value.Column >= Dg.ColumnCount Then Return
+                If Not Dg.Columns(value.Column).Visible Then Return
+                Dg.CurrentCell = Dg(value.Column, Math.Max(0, Math.Min(value.Row, Dg.RowCount - 1)))
+            End Set
+        End Property
+
+        ''' <summary>Ends the edit of the row under the cursor, so that a new row joins its table.</summary>
+        Public Sub ValidateDrUnder()
+            Dim V = If(Dg.CurrentRow Is Nothing, Nothing, TryCast(Dg.CurrentRow.DataBoundItem, DataRowView))
+            If V IsNot Nothing AndAlso V.IsNew Then V.EndEdit()
+        End Sub
+
+        Friend Function SelectedDatarows() As List(Of DataRow)
+            Dim Rows As IEnumerable(Of DataGridViewRow) = If(Dg.SelectedRows.Count > 0, Dg.SelectedRows.Cast(Of DataGridViewRow), Dg.SelectedCells.Cast(Of DataGridViewCell).Select(Function(c) c.OwningRow))
+            Return Rows.Distinct.OrderBy(Function(r) r.Index).Select(Function(r) TryCast(r.DataBoundItem, DataRowView)).Where(Function(v) v IsNot Nothing).Select(Function(v) v.Row).ToList
+        End Function
+
+        Friend Sub SelectRowByKey(Key As String)
+            If _Dt.PrimaryKey.Length = 0 Then Return
+            For Each R As DataGridViewRow In Dg.Rows
+                Dim V = TryCast(R.DataBoundItem, DataRowView)
+                If V IsNot Nothing AndAlso V.Row(_Dt.PrimaryKey(0)).ToString = Key Then
+                    Dg.CurrentCell = R.Cells.Cast(Of DataGridViewCell).First(Function(c) c.Visible)
+                    Return
+                End If
+            Next
+        End Sub
+
+#Region "Edit"
+        Private Sub Dg_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles Dg.CellBeginEdit
+            Dim Dr = CurrentDr
+            _OldValue = If(Dr Is Nothing, DBNull.Value, Dr(Dg.Columns(e.ColumnIndex).DataPropertyName))
+        End Sub
+
+        Private Sub Dg_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles Dg.CellEndEdit
+            Dim Dr = CurrentDr
+            If Dr Is Nothing Then Return
+            Dim Field = Dg.Columns(e.ColumnIndex).DataPropertyName
+            Dim NewValue As Object = Dr(Field)
+            If NewValue.Equals(_OldValue) Then Return
+            Dr(Field) = _OldValue
+            Pol.DontSaveNewValue = False
+            Pol.Pols.OnBeforeValueValidate(Me, NewValue)
+            If Pol.DontSaveNewValue Then Return
+            Dr(Field) = NewValue
+            Dr.EndEdit()
+            ValidateDrUnder()
+            Try
+                GlobalFunctions.Pold.SaveDatarow(Dr)
+            Catch ex As Exception
+                GlobalFunctions.PolyStatusAlert(ex.Message)
+                Return
+            End Try
+            Pol.Pols.OnValueValidate(Me, NewValue)
+        End Sub
+#End Region
+
+#Region "Delete"
+        Private Sub Dg_KeyDown(sender As Object, e As KeyEventArgs) Handles Dg.KeyDown
+            If e.KeyCode = Keys.Delete AndAlso Not Dg.IsCurrentCellInEditMode AndAlso Dg.SelectedRows.Count > 0 Then
+                DeleteSelectedRows()
+                e.Handled = True
+            End If
+        End Sub
+
+        Public Sub DeleteSelectedRows()
+            Dim Rows = SelectedDatarows()
+            If Rows.Count = 0 Then Return
+            Pol.Pols.OnBeforeDeletedDataRow(Me)
+            For Each Dr In Rows
+                Dr.Delete()
+                GlobalFunctions.Pold.SaveDatarow(Dr)
+                Pol.Pols.OnDeleteDatarow(Me, Dr)
+            Next
+        End Sub
+#End Region
+
+#Region "Drag and drop"
+        Private Sub Dg_MouseDown(sender As Object, e As MouseEventArgs) Handles Dg.MouseDown
+            _DragRows = Nothing
+            Dim H = Dg.HitTest(e.X, e.Y)
+            If e.Button <> MouseButtons.Left OrElse H.Type <> DataGridViewHitTestType.RowHeader Then Return
+            _DragRows = SelectedDatarows()
+            Dim V = TryCast(Dg.Rows(H.RowIndex).DataBoundItem, DataRowView)
+            If V IsNot Nothing AndAlso Not _DragRows.Contains(V.Row) Then _DragRows = New List(Of DataRow) From {V.Row}
+            _DragStart = e.Location
+        End Sub
+
+        Private Sub Dg_MouseMove(sender As Object, e As MouseEventArgs) Handles Dg.MouseMove
+            If _DragRows Is Nothing OrElse _DragRows.Count = 0 OrElse e.Button <> MouseButtons.Left Then Return
+            If Math.Abs(e.X - _DragStart.X) < SystemInformation.DragSize.Width AndAlso Math.Abs(e.Y - _DragStart.Y) < SystemInformation.DragSize.Height Then Return
+            Dim Rows = _DragRows
+            _DragRows = Nothing
+            Dg.DoDragDrop(Rows, DragDropEffects.Move)
+        End Sub
+
+        Private Sub Dg_DragOver(sender As Object, e As DragEventArgs) Handles Dg.DragOver
+            e.Effect = If(e.Data.GetDataPresent(GetType(List(Of DataRow))), DragDropEffects.Move, DragDropEffects.None)
+        End Sub
+
+        ''' <summary>Upper half of the target row: 1 (above), lower half: 2 (below); with Ctrl: 4 and 3.</summary>
+        Private Sub Dg_DragDrop(sender As Object, e As DragEventArgs) Handles Dg.DragDrop
+            Dim Pt = Dg.PointToClient(New Point(e.X, e.Y))
+            Dim H = Dg.HitTest(Pt.X, Pt.Y)
+            If H.RowIndex < 0 Then Return
+            Dim V = TryCast(Dg.Rows(H.RowIndex).DataBoundItem, DataRowView)
+            If V Is Nothing Then Return
+            Dim R = Dg.GetRowDisplayRectangle(H.RowIndex, False)
+            Dim Upper = Pt.Y < R.Top + R.Height \ 2
+            Dim Ctrl = (e.KeyState And 8) = 8
+            DropRows(e.Data.GetData(GetType(List(Of DataRow))), V.Row, If(Upper, If(Ctrl, 4, 1), If(Ctrl, 3, 2)))
+        End Sub
+
+        Public Sub DropRows(MoveDatarows As List(Of DataRow), TargetDatarow As DataRow, TargetDestination As Short)
+            Dim DontRefreshCurrentcell As Boolean
+            Dim C = CurrentCell
+            Pol.Pols.OnDragDropRow(Me, MoveDatarows, TargetDatarow, TargetDestination, DontRefreshCurrentcell)
+            If Not DontRefreshCurrentcell Then CurrentCell = C
+        End Sub
+#End Region
+
+        Private Sub Dg_CurrentCellChanged(sender As Object, e As EventArgs) Handles Dg.CurrentCellChanged
+            RaiseEvent CurrentRowChanged()
+        End Sub
+    End Class
+
+    ''' <summary>A cell of a PolyGrid: its row and column index and the field it shows.</summary>
+    Public Class PolyCell
+        Public Row As Integer
+        Public Column As Integer
+        Public FieldName As String
+
+        Public ReadOnly Property FieldNameWithoutAccodance As String
+            Get
+                Dim F = FieldName.Trim("{"c, "}"c)
+                Return F.Substring(F.LastIndexOf("."c) + 1)
+            End Get
+        End Property
+    End Class
+End Namespace
+
+Namespace Polymorphe3
+    Public Class PolyGrid
+        Inherits PolymorpheRévolution.PolyGrid
+    End Class
+End Namespace

@@ -1,0 +1,45 @@
+' Stand-in for the maker's PolyMenu2, the menu bar at the top of a SecondPanel window, written from
+' src/SecondPanel*.vb. Its Menu button brings the main window forward; the tool bars of the content
+' (LoadExternalToolStrip) show under it.
+Namespace PolymorpheRévolution
+    Public Class PolyMenu2
+        Inherits UserControl
+
+        Private Ts As New ToolStrip With {.Dock = DockStyle.Top}
+        Private BtnMenu As New ToolStripButton("Menu")
+        Private _External As ToolStrip()
+
+        Public Property ActionList As String
+        Public Property DVisible As Boolean
+        Public Property ViewGeneralMenu As Boolean
+
+        Public Sub New()
+            Ts.Items.Add(BtnMenu)
+            Controls.Add(Ts)
+            AddHandler BtnMenu.Click, Sub() If GlobalFunctions.SequoiaForm IsNot Nothing Then GlobalFunctions.SequoiaForm.Activate()
+        End Sub
+
+        Public Property ShowMainMenu As Boolean
+            Get
+                Return BtnMenu.Available
+            End Get
+            Set(Value As Boolean)
+                BtnMenu.Available = Value
+            End Set
+        End Property
+
+        Public Sub LoadExternalToolStrip(Strips As ToolStrip())
+            If _External IsNot Nothing Then
+                For Each T In _External
+                    Controls.Remove(T)
+                Next
+            End If
+            _External = Strips
+            For Each T In Strips
+                T.Dock = DockStyle.Top
+                Controls.Add(T)
+                T.BringToFront()
+            Next
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,92 @@
+''' <summary>
+''' The needs calculation (C_Besoin_Graphique, C_Besoin_Net) on the test base, each test on headers
+''' and articles of its own; the explosions use the demo bills of materials (db/05_business.sql and
+''' db/50_besoin.sql: PORTAIL → 2 VANTAIL of {CF_LARGEUR}/2 → {PARENT_LONGUEUR}/1000*2+2 m of TUBE,
+''' whose loss coefficient is 1.05).
+''' </summary>
+Public Class BesoinTests
+    Private Const Cs As String = "Data Source=127.0.0.1,54329;Initial Catalog=SQPX_TEST;Integrated Security=True"
+    Private ReadOnly P As New PolyData.PolyData(Cs)
+
+    ''' <summary>The rows of the query, values separated by spaces and rows by "|".</summary>
+    Private Function Rows(Sql As String) As String
+        Return String.Join("|", P.GetDataQuery(Sql).Rows.Cast(Of DataRow).Select(Function(R) String.Join(" ", R.ItemArray.Select(
+            Function(V) If(TypeOf V Is Decimal, CDec(V).ToString("0.####", Globalization.CultureInfo.InvariantCulture), V.ToString)))))
+    End Function
+
+    Private Sub Explode(Et As String)
+        Dim Dt As New DataTable
+        Dt.Columns.Add("ET_GLOBAL", GetType(Guid))
+        Dt.Rows.Add(New Guid(Et))
+        Dim B As New Sequoia.C_Besoin_Graphique(Cs, Nothing, Nothing)
+        B.Calcul(Dt)
+        B.ShowDialog()
+    End Sub
+
+    ''' <summary>Runs Act and closes the first message box shown within 30 s (on any thread); gives its title.</summary>
+    Private Function Answer(Act As Action) As String
+        Dim Title As String = Nothing
+        Dim Watch As New Threading.Thread(Sub()
+                                              For i = 1 To 300
+                                                  Threading.Thread.Sleep(100)
+                                                  For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox")).ToList
+                                                      Title = F.Text
+                                                      F.BeginInvoke(Sub() F.Close())
+                                                  Next
+                                                  If Title IsNot Nothing Then Exit For
+                                              Next
+                                          End Sub) With {.IsBackground = True}
+        Watch.Start()
+        Act()
+        Return Title
+    End Function
+
+    Public Sub ThreeLevelsExplodeWithFormulasAndLoss()
+        P.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000001', 'Commande', 'BT1', 0);
+            INSERT INTO LG_GLOBALE (LG_GLOBALE, ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000011', 'b7e50000-0000-4000-8000-000000000001', 1, 'PORTAIL', 'MAG', 2);
+            UPDATE LG_GLOBALE_CONFIGURE SET VALEUR = '2000' WHERE LG_GLOBALE = 'b7e50000-0000-4000-8000-000000000011'")
+        Explode("b7e50000-0000-4000-8000-000000000001")
+        Same("PORTAIL 000 0 2 2|VANTAIL 000001 1000 4 4|TUBE 000001001  16 16.8",
+             Rows("SELECT COMPOSANT, CLE, LONGUEUR, BESOIN_BRUT_SP, BESOIN_BRUT FROM BESOIN WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000001' ORDER BY CLE"))
+        Same("0 dbo True", Rows("SELECT BLOQUE, BESOIN_CALCULE_PAR, DATE_CALCUL_BESOIN IS NOT NULL FROM ET_GLOBAL WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000001'"))
+    End Sub
+
+    Public Sub AFormulaErrorIsLoggedAndItsComponentLeftOut()
+        P.ExecuteQuery("INSERT INTO ARTICLE (ARTICLE, COEFF_PERTE) VALUES ('BT_ERR', 1);
+            INSERT INTO NOMENCLATURE (ARTICLE, SOUS_ORDRE, COMPOSANT, QUANTITE) VALUES ('BT_ERR', 1, 'TUBE', '{CF_INCONNUE}*2'), ('BT_ERR', 2, 'JANTE', '3');
+            INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000002', 'Commande', 'BT2', 0);
+            INSERT INTO LG_GLOBALE (ET_GLOBAL, LIGNE, ARTICLE, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000002', 1, 'BT_ERR', 1)")
+        Dim Errors As Integer = P.GetDataScalar("SELECT COUNT(*) FROM SYS_ERREUR_BESOIN WHERE MESSAGE LIKE 'Erreur Calcul de Besoin%CF_INCONNUE%'")
+        Explode("b7e50000-0000-4000-8000-000000000002")
+        Check(P.GetDataScalar("SELECT COUNT(*) FROM SYS_ERREUR_BESOIN WHERE MESSAGE LIKE 'Erreur Calcul de Besoin%CF_INCONNUE%'") > Errors, "error logged")
+        Same("BT_ERR 1|JANTE 3", Rows("SELECT COMPOSANT, BESOIN_BRUT FROM BESOIN WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000002' ORDER BY CLE"))
+    End Sub
+
+    Public Sub ABlockedHeaderIsRefused()
+        P.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000003', 'Commande', 'BT3', 1);
+            INSERT INTO LG_GLOBALE (ET_GLOBAL, LIGNE, ARTICLE, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000003', 1, 'VELO', 1)")
+        Same("Polymorphe 2.0", Answer(Sub() Explode("b7e50000-0000-4000-8000-000000000003")))
+        Same("1 True 0", Rows("SELECT BLOQUE, DATE_CALCUL_BESOIN IS NULL, (SELECT COUNT(*) FROM BESOIN B WHERE B.ET_GLOBAL = E.ET_GLOBAL) FROM ET_GLOBAL E WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000003'"))
+    End Sub
+
+    Public Sub AnArticleAloneExplodesPerUnitOnTheSystemHeader()
+        P.ExecuteQuery("DELETE FROM FLUX_TYPE WHERE FLUX_TYPE = 'Système'")
+        Dim B As New Sequoia.C_Besoin_Graphique(Cs, Nothing, Nothing)
+        B.Calcul_Besoin_Systéme("VELO", False, 4)
+        B.ShowDialog()
+        Same(1, P.GetDataScalar("SELECT COUNT(*) FROM FLUX_TYPE WHERE FLUX_TYPE = 'Système'"))
+        Same("VELO 1|CADRE 1|TUBE 3.36|ROUE 2|JANTE 2|RAYON 72", Rows("SELECT B.COMPOSANT, B.BESOIN_BRUT FROM BESOIN B INNER JOIN ET_GLOBAL E ON E.ET_GLOBAL = B.ET_GLOBAL WHERE E.TYPE = 'Système' AND E.CREATEUR = user_name() ORDER BY B.CLE"))
+    End Sub
+
+    Public Sub NetNeedsCreateForecastOrdersLevelByLevelAndMarkThemBalanced()
+        P.ExecuteQuery("INSERT INTO ARTICLE (ARTICLE, COEFF_PERTE, STOCK_MINI) VALUES ('BTN_A', 1, 0), ('BTN_B', 1, 0);
+            INSERT INTO NOMENCLATURE (ARTICLE, SOUS_ORDRE, COMPOSANT, QUANTITE) VALUES ('BTN_A', 1, 'BTN_B', '2'), ('BTN_B', 1, 'TUBE', '1');
+            INSERT INTO STOCK_MVT (ARTICLE, LOCALISATION, QUANTITE, NON_DISPO) VALUES ('BTN_A', 'MAG', 2, 0), ('BTN_B', 'MAG', 1, 0);
+            INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, DATE_LIVRAISON_SOUHAITEE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000004', 'Commande', 'BT4', '2031-01-10', 0);
+            INSERT INTO LG_GLOBALE (ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000004', 1, 'BTN_A', 'MAG', 5)")
+        Dim N As New Sequoia.C_Besoin_Net(P)
+        N.StartCalcul()
+        N.ShowDialog()
+        Same("BTN_A 3 2031-01-10 1|BTN_B 5 2031-01-10 1", Rows("SELECT L.ARTICLE, L.QUANTITE_U_STOCK, to_char(E.DATE_LIVRAISON_SOUHAITEE, 'YYYY-MM-DD'), B.SOLDE FROM ET_GLOBAL E INNER JOIN LG_GLOBALE L ON L.ET_GLOBAL = E.ET_GLOBAL INNER JOIN BESOIN B ON B.LG_GLOBALE = L.LG_GLOBALE AND B.NIVEAU = 0 WHERE E.TYPE = 'OF Prévisionnel' AND L.ARTICLE LIKE 'BTN%' ORDER BY 1"))
+    End Sub
+End Class

@@ -1,0 +1,176 @@
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports CrystalDecisions.CrystalReports.Engine
+Imports PolymorpheRévolution
+
+''' <summary>Gutemberg (the report viewer), on the reports of a folder that chemin_etat names, and Etat (its settings).</summary>
+Public Class ReportTests
+    Private Shared ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "sequoia-etats")
+    Private ReadOnly Pold As New PolyData.PolyData(Nothing)
+
+    Public Sub New()
+        GlobalFunctions.Pold = Pold
+        If GlobalFunctions.StInfos Is Nothing Then GlobalFunctions.StInfos = New ToolStripStatusLabel
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(Path.Combine(Folder, "essai.rpt"), "Parameter=Jour;DateField;Jour;" & vbLf)
+        Pold.SetParameter("chemin_etat", Folder)
+    End Sub
+
+    ''' <summary>Runs a report action whose settings are the given key, value pairs.</summary>
+    Private Function Report(ParamArray KeysValues() As String) As Sequoia.Gutemberg
+        Dim Sl As New Collection
+        For i = 0 To KeysValues.Length - 1 Step 2
+            Sl.Add(KeysValues(i + 1), KeysValues(i))
+        Next
+        Dim G As New Sequoia.Gutemberg With {.Pols = New Polymorphes, .Pold = Pold}
+        Dim Sp As New Sequoia.SecondPanel
+        Sp.Pnl_Tc.Controls.Add(G)
+        G.LoadData(Sl)
+        Return G
+    End Function
+
+    Private Shared Function Values(G As Sequoia.Gutemberg, Name As String) As String
+        Dim Rd As ReportDocument = CType(G.Controls(0), CrystalDecisions.Windows.Forms.CrystalReportViewer).ReportSource
+        Return String.Join("|", Rd.DataDefinition.ParameterFields(Name).CurrentValues.Select(Function(V) CStr(V.Value)))
+    End Function
+
+    Private Shared Function Private_(Name As String, ParamArray Args() As Object) As Object
+        Return GetType(Sequoia.Gutemberg).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New Sequoia.Gutemberg, Args)
+    End Function
+
+    Public Sub ParamLinkFillsTheReportParameters()
+        Dim G = Report("FileName", "essai.rpt", "ParamLink", "NomÐDURANDÐFalse¥ListeÐA|'B'ÐFalse¥IdÐ5e9d1c2a-0000-4000-8000-000000000001¥ClientÐSELECT TIERS FROM TIERS WHERE TIERS = 'DURAND'ÐFalse¥JourÐGETDATE()ÐFalse¥")
+        Same("DURAND", Values(G, "Nom"))
+        Same("A|B", Values(G, "Liste"))
+        Same("{5e9d1c2a-0000-4000-8000-000000000001}", Values(G, "Id"))
+        Same("DURAND", Values(G, "Client"))
+        Same(Today, CDate(Values(G, "Jour")).Date)
+    End Sub
+
+    Public Sub OnlyAThirdFieldTrueAsksForDispatch()
+        Check(Private_("Test_Dispatch", "AÐ1ÐFalse¥BÐSELECT 1Ðtrue¥"))
+        Check(Not Private_("Test_Dispatch", "AÐ1ÐFalse¥BÐtrue¥"))
+    End Sub
+
+    ''' <summary>A flagged query prints the report once per row with that row's value, and each print is traced.</summary>
+    Public Sub DispatchPrintsOncePerRowOfTheQuery()
+        Dim Before = ReportDocument.Printed.Count
+        Dim Traces = CInt(Pold.GetDataScalar("SELECT COUNT(*) FROM EVENEMENT WHERE MESSAGE = 'essai'"))
+        Report("FileName", "essai.rpt", "DirectPrint", "True", "NbCopy", "2", "PrintTrace", "SELECT 'trace'",
+               "ParamLink", "ArticleÐSELECT ARTICLE FROM ARTICLE WHERE ARTICLE IN ('CADRE', 'ROUE') ORDER BY ARTICLEÐTrue¥TitreÐFicheÐFalse¥")
+        Dim Printed = ReportDocument.Printed.Skip(Before).Select(Function(P) P.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)).ToList
+        Same(2, Printed.Count)
+        Check(Printed(0).Contains("Article=CADRE") And Printed(0).Contains("Titre=Fiche") And Printed(0).Contains("Copies=2"), String.Join(" ", Printed(0)))
+        Check(Printed(1).Contains("Article=ROUE") And Printed(1).Contains("Titre=Fiche"), String.Join(" ", Printed(1)))
+        Same(Traces + 2, CInt(Pold.GetDataScalar("SELECT COUNT(*) FROM EVENEMENT WHERE MESSAGE = 'essai' AND ATTACHE = 'trace'")))
+    End Sub
+
+    Public Sub IsGuidChecksTheLayout()
+        Check(Private_("IsGuid", "5e9d1c2a-0000-4000-8000-000000000001"))
+        Check(Not Private_("IsGuid", "5e9d1c2a0-000-4000-8000-000000000001"))
+        Check(Not Private_("IsGuid", "{5e9d1c2a-0000-4000-8000-00000000001}"))
+    End Sub
+
+    Public Sub EtatSavesAndReloadsItsKeys()
+        Dim Dt = Pold.GetDataQuery("SELECT * FROM SYS_ACTION2 WHERE ID IS NULL", "SYS_ACTION2")
+        Dim Id = Guid.NewGuid
+        Dt.Rows.Add(Dt.NewRow)
+        Dt.Rows(0)("ID") = Id : Dt.Rows(0)("LIBELLE") = "Essai" : Dt.Rows(0)("TYPE") = "Etat"
+        Pold.SaveDatarow(Dt.Rows(0))
+        Dim E As New Sequoia.Etat(Pold.ConnnectionString)
+        E.LoadData(Id)
+        E.TxtFileName.Text = "essai.rpt"
+        E.RBMail.Checked = True
+        E.DUD.SelectedItem = "3"
+        E.TxtDestinataire.Text = "client@example.com"
+        E.dg.Rows.Add("Titre", "{QUESTION}", False)
+        E.dg.Rows.Add("Client", "SELECT TIERS FROM TIERS", True)
+        E.SaveData()
+        E = New Sequoia.Etat(Pold.ConnnectionString)
+        E.LoadData(Id)
+        E.TxtFileName.Text = "autre.rpt"
+        E.SaveData()
+        E = New Sequoia.Etat(Pold.ConnnectionString)
+        E.LoadData(Id)
+        Same("autre.rpt", E.TxtFileName.Text)
+        Check(E.RBMail.Checked And Not E.RBImpression.Checked)
+        Same("3", E.DUD.Text)
+        Same("client@example.com", E.TxtDestinataire.Text)
+        Same("TitreÐ{QUESTION}ÐFalse¥ClientÐSELECT TIERS FROM TIERSÐTrue¥", CType(E.dg.Tag, DataRow)("VALEUR"))
+        Same(2, E.dg.Rows.Count)
+        Same("True", E.dg(2, 1).Value)
+    End Sub
+
+    ''' <summary>Centimetres become pixels at the image's resolution, capped by the given one (a 96 dpi image here).</summary>
+    Public Sub ConvertImageSizesInCentimetresAndRotates()
+        Dim F = Path.Combine(Folder, "image.png")
+        Using B As New Bitmap(200, 100)
+            B.SetResolution(96, 96)
+            B.Save(F, Imaging.ImageFormat.Png)
+        End Using
+        Dim G As New Sequoia.Gutemberg
+        Using I As New Bitmap(New MemoryStream(G.ConvertImage(F, 5, 0, "90")))
+            Same(New Size(100, 189), I.Size)
+        End Using
+        Using I As New Bitmap(New MemoryStream(G.ConvertImage(F, 0, 4, "WH90", 72, 72)))
+            Same(New Size(113, 200), I.Size)
+        End Using
+        Using I As New Bitmap(New MemoryStream(G.ConvertImage(F, 1, 0, "WH270", 72, 72)))
+            Same(New Size(28, 100), I.Size)
+        End Using
+    End Sub
+
+    Public Sub GetBarCode2DGivesAReadableBlackAndWhiteCode()
+        Dim G As New Sequoia.Gutemberg
+        Using B = G.GetBarCode2D("Sequoia 12"), P As New Bitmap(B.Width + 24, B.Height + 24)
+            For X = 0 To B.Width - 1
+                For Y = 0 To B.Height - 1
+                    Check(B.GetPixel(X, Y).ToArgb = Color.Black.ToArgb Or B.GetPixel(X, Y).ToArgb = Color.White.ToArgb)
+                Next
+            Next
+            Using Gr = Graphics.FromImage(P)
+                Gr.Clear(Color.White)
+                Gr.DrawImageUnscaled(B, 12, 12)
+            End Using
+            Same("SEQUOIA 12", New ZXing.BarcodeReader().Decode(P).Text)
+        End Using
+    End Sub
+
+    ''' <summary>Direct mail sends the PDF export and the associated documents to the SMTP server of "Serveur SMTP".</summary>
+    Public Sub DirectSendMailsTheExportAndTheAssociatedDocuments()
+        File.WriteAllText(Path.Combine(Folder, "cgv.txt"), "conditions")
+        Dim L As New TcpListener(Net.IPAddress.Loopback, 0)
+        L.Start()
+        Pold.SetParameter("Serveur SMTP", "127.0.0.1:" & CType(L.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim Mail = Task.Run(Function() Sink(L))
+        Report("FileName", "essai.rpt", "DirectSend", "True", "MailDestinataire", "client@example.com", "PDFName", "Fiche",
+               "SubjectMail", "Votre fiche", "ParamLink", "NomÐDURANDÐFalse¥",
+               "DocAssociates", "SELECT VALEUR || '\*.txt' FROM SYS_PARAMETRE WHERE SYS_PARAMETRE = 'chemin_etat'")
+        Check(Mail.Wait(10000), "no mail")
+        L.Stop()
+        For Each S In {"Subject: Votre fiche", "client@example.com", "Fiche.pdf", "cgv.txt"}
+            Check(Mail.Result.Contains(S), S & " missing in " & Mail.Result)
+        Next
+    End Sub
+
+    ''' <summary>Takes one SMTP session and returns what came after DATA.</summary>
+    Private Shared Function Sink(L As TcpListener) As String
+        Using C = L.AcceptTcpClient(), S = C.GetStream(), R As New StreamReader(S), W As New StreamWriter(S) With {.AutoFlush = True, .NewLine = vbCrLf}
+            Dim Data As New Text.StringBuilder, InData = False
+            W.WriteLine("220 sink")
+            Do
+                Dim Line = R.ReadLine()
+                If Line Is Nothing OrElse (Not InData AndAlso Line.StartsWith("QUIT")) Then Exit Do
+                If InData Then
+                    InData = Line <> "."
+                    If InData Then Data.AppendLine(Line) Else W.WriteLine("250 ok")
+                Else
+                    InData = Line.StartsWith("DATA")
+                    W.WriteLine(If(InData, "354 go", "250 ok"))
+                End If
+            Loop
+            W.WriteLine("221 bye")
+            Return Data.ToString
+        End Using
+    End Function
+End Class
