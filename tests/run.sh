@@ -7,6 +7,6 @@ out=$here/tests/Sequoia.Tests/bin/Debug/net48
 dotnet build "$here/tests/Sequoia.Tests/Sequoia.Tests.vbproj" -nologo -v q
 bash "$here/stubs/sqlserver/start.sh" "${SEQUOIA_DATA:-$here/.data}" --reset SQPX_TEST
 printf '\n\n127.0.0.1,54329/SQPX_TEST\n' > "$out/Config.txt"
-export MONO_IOMAP=all
+export MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
 cd "$out"
 xvfb-run -a mono Sequoia.Tests.exe "$@"

@@ -107,6 +107,10 @@ Namespace PolyData
                         Dim Keys = Info(TableName).Keys
                         If Keys.Count > 0 AndAlso Keys.All(Function(K) Result.Columns.Contains(K)) Then
                             Result.PrimaryKey = Keys.Select(Function(K) Result.Columns(K)).ToArray
+                            ' A new row gets its uniqueidentifier key at once, as NEWID() defaults give it.
+                            For Each K In Result.PrimaryKey.Where(Function(C) C.DataType Is GetType(Guid))
+                                AddHandler Result.TableNewRow, Sub(o, e) e.Row(K) = Guid.NewGuid
+                            Next
                         End If
                     End If
                 End If
@@ -331,6 +335,8 @@ Namespace PolyData
                                                               Dim N = M.Groups(1).Value.Replace("]]", "]")
                                                               Return If(Regex.IsMatch(N, "^\w+$"), N, """" & N.Replace("""", """""") & """")
                                                           End Function)
+            ' DROP USER x: its table rights go first, as SQL Server drops them with the user
+            S = Regex.Replace(S, "^\s*DROP\s+USER\s+(""(?:[^""]|"""")*""|\S+)", "REVOKE ALL ON ALL TABLES IN SCHEMA public FROM $1; DROP ROLE $1", O)
             ' ALTER VIEW → CREATE OR REPLACE VIEW
             S = Regex.Replace(S, "^\s*ALTER\s+VIEW\b", "CREATE OR REPLACE VIEW", O)
             ' dbo.name, sysobjects

@@ -33,8 +33,7 @@ Namespace Polymorphe3
 
         ''' <summary>Runs a query whose values are given as parameters @p0, @p1…</summary>
         Friend Shared Function Query(Sql As String, TableName As String, ParamArray Values() As Object) As DataTable
-            Dim Pold As Object = PolymorpheRévolution.GlobalFunctions.Pold
-            Return Pold.GetDataQuery(Sql, TableName, True, True, False, Nothing, Values)
+            Return PolymorpheRévolution.GlobalFunctions.Pold.GetDataQuery(Sql, TableName, True, True, False, Nothing, Values)
         End Function
     End Class
 

@@ -46,9 +46,10 @@ Namespace PolymorpheRévolution
                 Return Polymorphe3.GlobalPolymorphe.GetCellByRowColum(Me, Dg.CurrentCell.RowIndex, Dg.CurrentCell.ColumnIndex)
             End Get
             Set(value As PolyCell)
-                If value Is Nothing OrElse Dg.RowCount = 0 OrElse value.Column >= Dg.ColumnCount Then Return
+                Dim Last = If(Dg.NewRowIndex >= 0, Dg.NewRowIndex, Dg.RowCount) - 1
+                If value Is Nothing OrElse Last < 0 OrElse value.Column >= Dg.ColumnCount Then Return
                 If Not Dg.Columns(value.Column).Visible Then Return
-                Dg.CurrentCell = Dg(value.Column, Math.Max(0, Math.Min(value.Row, Dg.RowCount - 1)))
+                Dg.CurrentCell = Dg(value.Column, Math.Max(0, Math.Min(value.Row, Last)))
             End Set
         End Property
 

@@ -49,6 +49,7 @@ Namespace PolymorpheRévolution
 
         Public Sub LoadData(Where As String)
             Me.Where = Where
+            If CurrentDt Is Nothing Then PgGrid.CurrentDt = Polymorphe3.GlobalPolymorphe.Query("SELECT * FROM " & TableMain & " WHERE 1 = 0", TableMain)
             Pols.OnBeforeLoadData(Me)
             Dim W As New List(Of String)
             Dim Values As New List(Of Object)

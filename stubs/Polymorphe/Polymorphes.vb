@@ -173,7 +173,7 @@ Namespace PolymorpheRévolution
                     Args(i) = Ps(i).DefaultValue
                 End If
             Next
-            LastLoadObject = M.Invoke(Sq, Args)
+            M.Invoke(Sq, Args)
         End Sub
 
         ''' <summary>Opens the settings panel of the action (the program's ParamAction for its type) in a dialog; OK saves.</summary>

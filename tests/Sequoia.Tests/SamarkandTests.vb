@@ -66,8 +66,8 @@ Public Class SamarkandTests
         Application.DoEvents()
     End Sub
 
-    Private Shared Function Child(P As Polymorphe, Id As String) As Polymorphe
-        Return P.Children.First(Function(C) C.Text = Id)
+    Private Shared Function Child(P As Polymorphe, Title As String) As Polymorphe
+        Return P.Children.First(Function(C) C.Text = Title)
     End Function
 
     Private Shared Function Column(P As Polymorphe, Field As String) As String
@@ -240,7 +240,8 @@ End Class"
         Directory.CreateDirectory(Folder)
         BuildPerso(Path.Combine(Folder, "Fonction perso.dll"))
         Dim Installed = Path.Combine(Application.StartupPath, "Fonction Perso.DLL"), Log = Path.Combine(Application.StartupPath, "perso.log")
-        File.Delete(Installed)
+        File.WriteAllText(Installed, "ancienne version")
+        File.SetLastWriteTime(Installed, New Date(2000, 1, 1))
         File.Delete(Log)
         Dim Logged = Function(Line As String) File.Exists(Log) AndAlso File.ReadAllLines(Log).Contains(Line)
         Db.SetParameter("Répertoire Fonction Perso", Folder)
@@ -252,8 +253,7 @@ End Class"
             Check(WaitFor(Function()
                               S.ExecutePersoDLL("PING", Nothing, "Action", Nothing)
                               Return Logged("action PING")
-                          End Function), "the DLL is copied and loaded")
-            Check(File.Exists(Installed))
+                          End Function), "the newer DLL is copied and loaded")
             Check(Logged("Init Polymorphes"))
             Db.ExecuteQuery("INSERT INTO SYS_ACTION_USER (ID_ACTION) VALUES ('5a3c4000-0000-4000-8000-0000000000a1')")
             S.P.TestActionForUser()
