@@ -305,7 +305,7 @@ CREATE TABLE EVENEMENT (
 
 -- Per-user images that reports read (Gutemberg.LoadImage).
 CREATE TABLE IMAGE (
-    ID_IMAGE uuid PRIMARY KEY DEFAULT gen_random_uuid(),
+    ID_IMAGE uuid DEFAULT gen_random_uuid(),
     ID citext,
     UTILISATEUR citext,
     IMAGE bytea

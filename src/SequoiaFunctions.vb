@@ -17,6 +17,8 @@ Partial Public Class SequoiaFunctions
         Dim Converter As String = _Pold.GetParameter("Chemin_Logiciel_PDFA", "")
         If Converter = "" OrElse Not IO.File.Exists(Filename) Then Exit Sub
         If Destination = "" Then Destination = Filename
+        ' The converter is an outside program: off Windows it takes the paths with "/".
+        If IO.Path.DirectorySeparatorChar = "/"c Then Filename = Filename.Replace("", "/") : Destination = Destination.Replace("", "/")
         Process.Start(Converter, """" & Filename & """ """ & Destination & """").WaitForExit()
     End Sub
 End Class

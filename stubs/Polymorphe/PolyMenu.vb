@@ -66,6 +66,7 @@ Namespace Polymorphe3
             _External = Ts
             For Each T In Ts
                 T.Dock = DockStyle.Top
+                T.Visible = True
                 Controls.Add(T)
                 T.BringToFront()
             Next

@@ -37,6 +37,7 @@ Namespace PolymorpheRévolution
             _External = Strips
             For Each T In Strips
                 T.Dock = DockStyle.Top
+                T.Visible = True
                 Controls.Add(T)
                 T.BringToFront()
             Next
