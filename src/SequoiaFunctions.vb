@@ -18,7 +18,7 @@ Partial Public Class SequoiaFunctions
         If Converter = "" OrElse Not IO.File.Exists(Filename) Then Exit Sub
         If Destination = "" Then Destination = Filename
         ' The converter is an outside program: off Windows it takes the paths with "/".
-        If IO.Path.DirectorySeparatorChar = "/"c Then Filename = Filename.Replace("", "/") : Destination = Destination.Replace("", "/")
+        If IO.Path.DirectorySeparatorChar = "/"c Then Filename = Filename.Replace("\", "/") : Destination = Destination.Replace("\", "/")
         Process.Start(Converter, """" & Filename & """ """ & Destination & """").WaitForExit()
     End Sub
 End Class

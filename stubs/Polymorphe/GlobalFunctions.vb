@@ -302,182 +302,47 @@ Namespace PolymorpheRévolution
 End Namespace
 
 Namespace Polymorphe3
-    Public Module GlobalFunctions
-        Public Property Pold As PolyData.PolyData
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.Pold
-            End Get
-            Set(Value As PolyData.PolyData)
-                PolymorpheRévolution.GlobalFunctions.Pold = Value
-            End Set
-        End Property
+    ''' <summary>The newer generation's name for the shared state and helpers: the same members.</summary>
+    Public Class GlobalFunctions
+        Inherits PolymorpheRévolution.GlobalFunctions
+    End Class
 
-        Public Property Pols As Polymorphes
+    ''' <summary>The members that the main window calls unqualified.</summary>
+    Public Module GlobalModule
+        Public ReadOnly Property Pold As PolyData.PolyData
             Get
-                Return CType(PolymorpheRévolution.GlobalFunctions.Pols, Polymorphes)
-            End Get
-            Set(Value As Polymorphes)
-                PolymorpheRévolution.GlobalFunctions.Pols = Value
-            End Set
-        End Property
-
-        Public Property StInfos As ToolStripStatusLabel
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.StInfos
-            End Get
-            Set(Value As ToolStripStatusLabel)
-                PolymorpheRévolution.GlobalFunctions.StInfos = Value
-            End Set
-        End Property
-
-        Public Property StOperations As ToolStripStatusLabel
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.StOperations
-            End Get
-            Set(Value As ToolStripStatusLabel)
-                PolymorpheRévolution.GlobalFunctions.StOperations = Value
-            End Set
-        End Property
-
-        Public Property StAlert As ToolStripStatusLabel
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.StAlert
-            End Get
-            Set(Value As ToolStripStatusLabel)
-                PolymorpheRévolution.GlobalFunctions.StAlert = Value
-            End Set
-        End Property
-
-        Public Property StProgress As ToolStripProgressBar
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.StProgress
-            End Get
-            Set(Value As ToolStripProgressBar)
-                PolymorpheRévolution.GlobalFunctions.StProgress = Value
-            End Set
-        End Property
-
-        Public Property SequoiaForm As Form
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.SequoiaForm
-            End Get
-            Set(Value As Form)
-                PolymorpheRévolution.GlobalFunctions.SequoiaForm = Value
-            End Set
-        End Property
-
-        Public Property ApplicationCultureInfo As Globalization.CultureInfo
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.ApplicationCultureInfo
-            End Get
-            Set(Value As Globalization.CultureInfo)
-                PolymorpheRévolution.GlobalFunctions.ApplicationCultureInfo = Value
-            End Set
-        End Property
-
-        Public Property LoiAntiFraudeDesactive As Boolean
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.LoiAntiFraudeDesactive
-            End Get
-            Set(Value As Boolean)
-                PolymorpheRévolution.GlobalFunctions.LoiAntiFraudeDesactive = Value
-            End Set
-        End Property
-
-        Public Property DefaultBackColorAction As Color
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.DefaultBackColorAction
-            End Get
-            Set(Value As Color)
-                PolymorpheRévolution.GlobalFunctions.DefaultBackColorAction = Value
-            End Set
-        End Property
-
-        Public Property SpeakerCorner As Form
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.SpeakerCorner
-            End Get
-            Set(Value As Form)
-                PolymorpheRévolution.GlobalFunctions.SpeakerCorner = Value
-            End Set
-        End Property
-
-        Public Property SqServices As Form
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.SqServices
-            End Get
-            Set(Value As Form)
-                PolymorpheRévolution.GlobalFunctions.SqServices = Value
-            End Set
-        End Property
-
-        Public Property _GED As Object
-            Get
-                Return PolymorpheRévolution.GlobalFunctions._GED
-            End Get
-            Set(Value As Object)
-                PolymorpheRévolution.GlobalFunctions._GED = Value
-            End Set
-        End Property
-
-        Public ReadOnly Property FtpSequoia As String
-            Get
-                Return PolymorpheRévolution.GlobalFunctions.FtpSequoia
+                Return GlobalFunctions.Pold
             End Get
         End Property
 
-        Public ReadOnly Property FtpUser As String
+        Public ReadOnly Property Pols As PolymorpheRévolution.Polymorphes
             Get
-                Return PolymorpheRévolution.GlobalFunctions.FtpUser
+                Return GlobalFunctions.Pols
             End Get
         End Property
 
         Public Function Isnull(Value As Object, Optional DefaultValue As Object = Nothing) As Object
-            Return PolymorpheRévolution.GlobalFunctions.Isnull(Value, DefaultValue)
+            Return GlobalFunctions.Isnull(Value, DefaultValue)
         End Function
 
         Public Function PolyMessage(Text As String, Optional Title As String = "Polymorphe 2.0", Optional Buttons As MessageBoxButtons = MessageBoxButtons.OK, Optional Icon As MessageBoxIcon = MessageBoxIcon.None, Optional DefaultButton As MessageBoxDefaultButton = MessageBoxDefaultButton.Button1) As DialogResult
-            Return PolymorpheRévolution.GlobalFunctions.PolyMessage(Text, Title, Buttons, Icon, DefaultButton)
+            Return GlobalFunctions.PolyMessage(Text, Title, Buttons, Icon, DefaultButton)
         End Function
 
         Public Sub PolyStatusInfos(Text As String, Optional Couleur As Color = Nothing)
-            PolymorpheRévolution.GlobalFunctions.PolyStatusInfos(Text, Couleur)
-        End Sub
-
-        Public Sub PolyStatusAlert(Text As String)
-            PolymorpheRévolution.GlobalFunctions.PolyStatusAlert(Text)
+            GlobalFunctions.PolyStatusInfos(Text, Couleur)
         End Sub
 
         Public Function ReplaceAccodance(P As PolymorpheRévolution.Polymorphe, Dr As DataRow, Text As String) As String
-            Return PolymorpheRévolution.GlobalFunctions.ReplaceAccodance(P, Dr, Text)
-        End Function
-
-        Public Sub FollowHyperLink(Link As String)
-            PolymorpheRévolution.GlobalFunctions.FollowHyperLink(Link)
-        End Sub
-
-        Public Function GetConfigElement(Key As String) As String
-            Return PolymorpheRévolution.GlobalFunctions.GetConfigElement(Key)
+            Return GlobalFunctions.ReplaceAccodance(P, Dr, Text)
         End Function
 
         Public Sub SetConfigElement(Key As String, Value As String)
-            PolymorpheRévolution.GlobalFunctions.SetConfigElement(Key, Value)
+            GlobalFunctions.SetConfigElement(Key, Value)
         End Sub
-
-        Public Sub SaveConfig()
-            PolymorpheRévolution.GlobalFunctions.SaveConfig()
-        End Sub
-
-        Public Sub FormSetBounds(F As Form, X As Integer, Y As Integer, Width As Integer, Height As Integer, Maximized As Boolean)
-            PolymorpheRévolution.GlobalFunctions.FormSetBounds(F, X, Y, Width, Height, Maximized)
-        End Sub
-
-        Public Function TopLeftIsInAllScreens(X As Integer, Y As Integer) As Boolean
-            Return PolymorpheRévolution.GlobalFunctions.TopLeftIsInAllScreens(X, Y)
-        End Function
 
         Public Function LockWindowUpdate(hWnd As IntPtr) As Boolean
-            Return PolymorpheRévolution.GlobalFunctions.LockWindowUpdate(hWnd)
+            Return GlobalFunctions.LockWindowUpdate(hWnd)
         End Function
     End Module
 End Namespace

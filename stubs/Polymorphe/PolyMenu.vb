@@ -58,18 +58,7 @@ Namespace Polymorphe3
 
         ''' <summary>Shows the tool strips of the loaded object (Gutemberg's) under the menu.</summary>
         Public Sub LoadExternalToolStrip(Ts As ToolStrip())
-            If _External IsNot Nothing Then
-                For Each T In _External
-                    Controls.Remove(T)
-                Next
-            End If
-            _External = Ts
-            For Each T In Ts
-                T.Dock = DockStyle.Top
-                T.Visible = True
-                Controls.Add(T)
-                T.BringToFront()
-            Next
+            PolymorpheRévolution.PolyMenu2.ShowStrips(Me, _External, Ts)
         End Sub
 
         Friend Function HideDropDowns() As Boolean

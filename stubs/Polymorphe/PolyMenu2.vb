@@ -29,16 +29,21 @@ Namespace PolymorpheRévolution
         End Property
 
         Public Sub LoadExternalToolStrip(Strips As ToolStrip())
-            If _External IsNot Nothing Then
-                For Each T In _External
-                    Controls.Remove(T)
+            ShowStrips(Me, _External, Strips)
+        End Sub
+
+        ''' <summary>Puts the tool strips of the loaded content under a menu, in place of the ones shown before.</summary>
+        Friend Shared Sub ShowStrips(Host As Control, ByRef External As ToolStrip(), Strips As ToolStrip())
+            If External IsNot Nothing Then
+                For Each T In External
+                    Host.Controls.Remove(T)
                 Next
             End If
-            _External = Strips
+            External = Strips
             For Each T In Strips
                 T.Dock = DockStyle.Top
                 T.Visible = True
-                Controls.Add(T)
+                Host.Controls.Add(T)
                 T.BringToFront()
             Next
         End Sub
