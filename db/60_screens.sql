@@ -51,9 +51,10 @@ END $$;
 
 -- Copies the article ARTICLE_BASE under the code ARTICLE and the designation DESIGNATION, with,
 -- for each flag at 1, its tariffs, its bill of materials (lines and their variable updates), its
--- configuration (questions and values) and its indexes.
-CREATE FUNCTION Duplique_Article(ARTICLE_BASE citext, ARTICLE citext, TARIF integer, NOMENCLATURE integer,
-                                 DESIGNATION citext, CONFIG integer, INDICE integer) RETURNS void LANGUAGE plpgsql AS $$
+-- configuration (questions and values) and its indexes. Config names only the article and the
+-- designation: every part is copied then.
+CREATE FUNCTION Duplique_Article(ARTICLE_BASE citext, ARTICLE citext, TARIF integer = 1, NOMENCLATURE integer = 1,
+                                 DESIGNATION citext = NULL, CONFIG integer = 1, INDICE integer = 1) RETURNS void LANGUAGE plpgsql AS $$
 #variable_conflict use_column
 DECLARE
     Src citext := $1;

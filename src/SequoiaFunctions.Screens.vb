@@ -59,8 +59,13 @@ Partial Public Class SequoiaFunctions
     ''' </summary>
     Public Sub Sq_Finalisation(Optional DataDirectory As String = "")
         If DataDirectory <> "" Then AppDomain.CurrentDomain.SetData("DataDirectory", DataDirectory)
+        Dim Main = Polymorphe3.GlobalFunctions.SequoiaForm
+        Dim Running = Main IsNot Nothing AndAlso Not Main.IsDisposed
         Using F As New Finalisation
             F.ShowDialog()
         End Using
+        ' Its errors end the program with Application.Exit, which under Mono closes every window but
+        ' posts its quit to the destroyed main window, leaving the process running: it is ended here.
+        If Running AndAlso Main.IsDisposed Then Environment.Exit(0)
     End Sub
 End Class

@@ -300,12 +300,10 @@ End Class"
         End Try
     End Sub
 
-    ''' <summary>The Crystal runtime installer cannot be fetched here (no registry key, no FTP server): the window opens all the same.</summary>
     Public Sub OpeningRunsAutoStartAndItsSettingsAndClosingRunsAutoExit()
         Db.ExecuteQuery("CREATE OR REPLACE FUNCTION AutoStart() RETURNS void LANGUAGE sql AS $$ INSERT INTO SYS_PARAMETRE VALUES ('S4 AutoStart', 'fait') ON CONFLICT DO NOTHING $$;
             CREATE OR REPLACE FUNCTION AutoExit() RETURNS void LANGUAGE sql AS $$ INSERT INTO SYS_PARAMETRE VALUES ('S4 AutoExit', 'fait') ON CONFLICT DO NOTHING $$")
         Db.SetParameter("Anti-Fraude TVA-Gestion des règlements désactivée", "true")
-        Db.SetParameter("Répertoire Etats", Path.GetTempPath)
         Dim Temp = Path.Combine(Application.StartupPath, "Temp")
         If Directory.Exists(Temp) Then Directory.Delete(Temp, True)
         Try
@@ -318,7 +316,6 @@ End Class"
             Same("fait", Db.GetParameter("S4 AutoExit"))
         Finally
             Db.SetParameter("Anti-Fraude TVA-Gestion des règlements désactivée", "false")
-            Db.SetParameter("Répertoire Etats", "")
             Db.ExecuteQuery("CREATE OR REPLACE FUNCTION AutoStart() RETURNS void LANGUAGE sql AS ''; CREATE OR REPLACE FUNCTION AutoExit() RETURNS void LANGUAGE sql AS ''")
         End Try
     End Sub
