@@ -192,7 +192,9 @@ Public Class C_Besoin_Net
                 Tb_Besoins = _Pold.GetDataQuery("SELECT ET_GLOBAL FROM ET_GLOBAL WHERE TYPE = 'OF Prévisionnel' AND DATE_CALCUL_BESOIN IS NULL AND CREATEUR = USER_NAME()", Nothing, False, False, True)
                 If Tb_Besoins IsNot Nothing Then
                     Bf_BN.Calcul(Tb_Besoins)
-                    Bf_BN.ShowDialog()
+                    ' Shown from the window's own thread: a second message loop on this worker paints
+                    ' at the same time as the window's and crashes the drawing library.
+                    Invoke(Sub() Bf_BN.ShowDialog())
                 End If
                 ' The dialog resets the cursor, so the wait cursor is set again.
                 Cursor.Current = Cursors.WaitCursor
