@@ -36,6 +36,7 @@ Public Class Generateur_Saisie
                     ' from the same grid shape.
                     COL = "TIERS"
                 Else
+                    Liste_Personnel += "'" + dr("ATELIER").ToString.Replace("'", "''") + "',"
                     COL = "ATELIER"
                 End If
             Catch

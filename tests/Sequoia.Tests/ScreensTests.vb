@@ -198,6 +198,28 @@ Public Class ScreensTests
         Same("0", Left)
     End Sub
 
+    Public Sub GenerateurSaisieTakesTheStaffOfTheSelectedWorkshops()
+        P.ExecuteQuery("INSERT INTO ATELIER (ATELIER) VALUES ('SCR_A'); INSERT INTO TIERS (TYPE, TIERS, DESIGNATION, ATELIER, INTERIM, INACTIF) VALUES ('Personnel', 'SCR_W1', 'Un', 'SCR_A', 0, 0)")
+        Dim Pols = Screen("ATELIER", "ATELIER = 'SCR_A'")
+        Pols.CurrentPolyGrid.Dg.SelectAll()
+        Dim Added As String = Nothing
+        Drive(AddressOf Sq.Sq_Generateur_Saisie, [On](Of Sequoia.Generateur_Saisie)(
+            Sub(F)
+                Click(F.LinkLabel1)
+                Click(F.LinkLabel2)
+                F.DTDeb.Value = #3/3/2031#
+                F.DTFin.Value = #3/3/2031#
+                F.HDeb.Text = "0800"
+                F.HFin.Text = "1200"
+                F.BtnAdd.PerformClick()
+                Added = Rows("SELECT TIERS FROM FICHE_SAISIE WHERE TIERS LIKE 'SCR_W%'")
+                F.BtnDelete.PerformClick()
+                F.Close()
+            End Sub), Pick("CONGE"), Pick("Journée entière"), Yes(), Yes())
+        Pols.FindForm.Close()
+        Same("SCR_W1", Added)
+    End Sub
+
     Public Sub GenerateurSaisieClosesWhenTheSelectionHoldsNoStaff()
         Dim Pols = Screen("TIERS", "TIERS = 'DURAND'")
         Pols.CurrentPolyGrid.Dg.SelectAll()
