@@ -26,9 +26,6 @@ Namespace PolymorpheRévolution
             Set(value As DataTable)
                 _Dt = value
                 Dg.DataSource = value
-                For Each C As DataGridViewColumn In Dg.Columns
-                    C.Visible = Not C.DataPropertyName.StartsWith("__")
-                Next
             End Set
         End Property
 

@@ -90,7 +90,7 @@ Public Class FrameworkTests
 
     Public Sub MenuIsBuiltFromTheActionRows()
         Dim Data = P.PMnu._Xml.Elements("Action").Single(Function(x) x.Attribute("Libelle").Value = "Données")
-        Same("Articles,Tiers", String.Join(",", Data.Elements("Action").Select(Function(x) x.Attribute("Libelle").Value)))
+        Same("Articles,Tiers,Ateliers", String.Join(",", Data.Elements("Action").Select(Function(x) x.Attribute("Libelle").Value)))
         Same("Polymorphe", Data.Elements("Action").First.Attribute("Type").Value)
         F.Close()
     End Sub
