@@ -113,7 +113,10 @@ Namespace CrystalDecisions.Windows.Forms
         End Sub
 
         Friend Sub Zoom(ByVal ZoomLevel As Integer)
-            If ZoomLevel > 0 Then Txt.Font = New Font(Txt.Font.FontFamily, 9.0F * ZoomLevel / 100)
+            If ZoomLevel <= 0 Then Return
+            Txt.Font = New Font(Txt.Font.FontFamily, 9.0F * ZoomLevel / 100)
+            ' Mono gives the box one line's height for its new font: it fills the page again.
+            Tabs.TabPages(0).PerformLayout()
         End Sub
 
         ''' <summary>Selects the next occurrence after the current selection, ignoring case.</summary>
