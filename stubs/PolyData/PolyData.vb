@@ -89,9 +89,7 @@ Namespace PolyData
             Try
                 Dim Result As New DataTable
                 Using Cn = Open(), Da As New NpgsqlDataAdapter(TSql(Query), Cn)
-                    For Each Value In If(Values, {})
-                        Da.SelectCommand.Parameters.AddWithValue("p" & Da.SelectCommand.Parameters.Count, If(Value, DBNull.Value))
-                    Next
+                    Bind(Da.SelectCommand, If(Values, {}))
                     Da.Fill(Result)
                 End Using
                 For Each C As DataColumn In Result.Columns
@@ -211,10 +209,21 @@ Namespace PolyData
 
         Private Shared Function Param(Cmd As NpgsqlCommand, Value As Object) As String
             If Value Is Nothing OrElse IsDBNull(Value) Then Return "NULL"
+            Return "@" & Add(Cmd, Value).ParameterName
+        End Function
+
+        ''' <summary>Binds the values as @p0, @p1… in order.</summary>
+        Private Shared Sub Bind(Cmd As NpgsqlCommand, Values As IEnumerable(Of Object))
+            For Each Value In Values
+                Add(Cmd, If(Value, DBNull.Value))
+            Next
+        End Sub
+
+        Private Shared Function Add(Cmd As NpgsqlCommand, Value As Object) As NpgsqlParameter
             Dim P = Cmd.Parameters.AddWithValue("p" & Cmd.Parameters.Count, Value)
             ' A text value takes the type of its column, as a literal would (uuid, timestamp, citext…).
             If TypeOf Value Is String Then P.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
-            Return "@" & P.ParameterName
+            Return P
         End Function
 
         ''' <summary>" WHERE KEY = value AND …" on the primary key of the row's table, values written as literals.</summary>
@@ -277,10 +286,7 @@ Namespace PolyData
 
         Private Function Scalar(Sql As String, ParamArray Values() As Object) As Object
             Using Cn = Open(), Cmd As New NpgsqlCommand(Sql, Cn)
-                For Each Value In Values
-                    Dim P = Cmd.Parameters.AddWithValue("p" & Cmd.Parameters.Count, If(Value, DBNull.Value))
-                    If TypeOf Value Is String Then P.NpgsqlDbType = NpgsqlTypes.NpgsqlDbType.Unknown
-                Next
+                Bind(Cmd, Values)
                 Dim V = Cmd.ExecuteScalar()
                 Return If(IsDBNull(V), Nothing, V)
             End Using

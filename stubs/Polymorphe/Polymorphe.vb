@@ -62,9 +62,7 @@ Namespace PolymorpheRévolution
                 Values.Add(If(_LinkedDr Is Nothing, DBNull.Value, _LinkedDr(L(0))))
             End If
             Dim Sql = "SELECT * FROM " & TableMain & If(W.Count > 0, " WHERE " & String.Join(" AND ", W), "") & If(Sort <> "", " ORDER BY " & Sort, "")
-            Dim Dt = Polymorphe3.GlobalPolymorphe.Query(Sql, TableMain, Values.ToArray)
-            Dt.TableName = TableMain
-            PgGrid.CurrentDt = Dt
+            PgGrid.CurrentDt = Polymorphe3.GlobalPolymorphe.Query(Sql, TableMain, Values.ToArray)
             PgGrid_CurrentRowChanged()
         End Sub
 
