@@ -677,6 +677,11 @@ Public Class Config
 
     Private Sub BtnOk_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnOk.Click
         Dim Dr As DataRow
+        ' The answers removed with their parent's value (ValueValidate) are deleted first, so that
+        ' a question added again is inserted anew.
+        For Each Dr In _Dt.Select(Nothing, Nothing, DataViewRowState.Deleted)
+            _Pold.SaveDatarow(Dr, False, 0, "")
+        Next
         For Row As Integer = 0 To Dg.Rows.Count - 1
             If Dg.Rows(Row).Tag.GetType Is GetType(DataRow) Then
                 Dr = Dg.Rows(Row).Tag

@@ -20,6 +20,12 @@ Public Class ConfigTests
         Line("ARTICLE") = "VELO_MESURE"
         Dt.Rows.Add(Line)
         P.SaveDatarow(Line)
+        Reopen()
+    End Sub
+
+    ''' <summary>Opens the line's configuration (again).</summary>
+    Private Sub Reopen()
+        If C IsNot Nothing Then C.Close()
         C = New Sequoia.Config(Cs, Nothing)
         C.Loaddata(Lg)
         C.Show()
@@ -92,6 +98,25 @@ Public Class ConfigTests
             Check(C.TxtHelp.Text.Contains("Le dérailleur propose au plus 21 vitesses."), C.TxtHelp.Text)
             Answer("NB_VITESSES", "9")
             Check(C.BtnOk.Enabled)
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Sub OkSavesTheRemovalOfSubAnswers()
+        Open()
+        Try
+            Answer("TAILLE", "54")
+            Answer("PORTE_BAGAGES", "True")
+            C.BtnOk.PerformClick()
+            Reopen()
+            Answer("PORTE_BAGAGES", "False")
+            C.BtnOk.PerformClick()
+            Check(Not Saved("LG_GLOBALE_CONFIGURE", "LG_GLOBALE", Lg).Keys.Any(Function(V) V.StartsWith("PORTE_BAGAGES\")), "unticked, its answers are gone")
+            Answer("PORTE_BAGAGES", "True")
+            Answer("PORTE_BAGAGES\CHARGE", "30")
+            C.BtnOk.PerformClick()
+            Same("30", Saved("LG_GLOBALE_CONFIGURE", "LG_GLOBALE", Lg)("PORTE_BAGAGES\CHARGE"))
         Finally
             Close()
         End Try
