@@ -205,7 +205,8 @@ Namespace PolymorpheRévolution
         ''' <summary>
         ''' Compiles Code as Visual Basic and returns the value of function Name: a bare expression,
         ''' statements that RETURN, or functions of their own (the first one stands in when Name is
-        ''' not declared). An error leaves its text in Msg and gives Nothing.
+        ''' not declared). An error leaves its text in Msg and gives it as the result too (Config marks a
+        ''' test with it), or Nothing once ShowError has shown it.
         ''' </summary>
         Public Shared Function CompileFunction(Pold As PolyData.PolyData, Code As String, Optional ShowError As Boolean = False, Optional Name As String = "Calcul", Optional ByRef Msg As String = Nothing) As Object
             If String.IsNullOrEmpty(Name) Then Name = "Calcul"
@@ -229,7 +230,7 @@ Namespace PolymorpheRévolution
             Catch ex As Exception
                 Msg = If(TypeOf ex Is Reflection.TargetInvocationException AndAlso ex.InnerException IsNot Nothing, ex.InnerException.Message, ex.Message)
                 If ShowError Then PolyMessage(Msg, "Polymorphe 2.0", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                Return Nothing
+                Return If(ShowError, Nothing, Msg)
             End Try
         End Function
 

@@ -103,6 +103,21 @@ Public Class ConfigTests
         End Try
     End Sub
 
+    Public Sub ATestThatDoesNotCompileIsMarkedAndKeepsOkDisabled()
+        P.ExecuteQuery("UPDATE ARTICLE_CONFIGURABLE SET TEST = 'Val(""{CF_NB_VITESSES}"") >' WHERE ARTICLE = 'VELO_MESURE' AND VARIABLE = 'NB_VITESSES'")
+        Open()
+        Try
+            Answer("TAILLE", "54")
+            Check(Not C.BtnOk.Enabled, "the test of NB_VITESSES does not compile")
+            C.Dg.CurrentCell = Row("NB_VITESSES").Cells(0)
+            Dim Err As String = Row("NB_VITESSES").Cells(0).Tag
+            Check(Err <> "" AndAlso C.TxtHelp.Text.EndsWith("Erreur dans votre formule de Test : " & vbLf & "Val(""{CF_NB_VITESSES}"") >" & vbLf & Err), C.TxtHelp.Text)
+        Finally
+            P.ExecuteQuery("UPDATE ARTICLE_CONFIGURABLE SET TEST = 'Val(""{CF_NB_VITESSES}"") <= 21' WHERE ARTICLE = 'VELO_MESURE' AND VARIABLE = 'NB_VITESSES'")
+            Close()
+        End Try
+    End Sub
+
     Public Sub OkSavesTheRemovalOfSubAnswers()
         Open()
         Try

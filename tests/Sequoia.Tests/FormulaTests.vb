@@ -31,16 +31,13 @@ Public Class FormulaTests
         Same(4, Run(F.Replace("Aire(2) * 3", "Aire(2)"), "Aire2"), "an undeclared name runs the first function")
     End Sub
 
-    Public Sub ErrorGivesMessageAndNothing()
+    Public Sub ErrorGivesItsMessageInMsgAndAsResult()
         Dim Msg As String = Nothing
-        Check(GlobalFunctions.CompileFunction(Nothing, "1 +", False, "Calcul", Msg) Is Nothing)
-        Check(Msg <> "", "compile error in msg")
+        Check(GlobalFunctions.CompileFunction(Nothing, "1 +", False, "Calcul", Msg) = Msg AndAlso Msg <> "", "compile error in msg")
         Msg = Nothing
-        Check(GlobalFunctions.CompileFunction(Nothing, "IF 1 THEN" & vbLf & "RETURN 1", False, "Calcul", Msg) Is Nothing)
-        Check(Msg <> "", "statement error in msg")
+        Check(GlobalFunctions.CompileFunction(Nothing, "IF 1 THEN" & vbLf & "RETURN 1", False, "Calcul", Msg) = Msg AndAlso Msg <> "", "statement error in msg")
         Msg = Nothing
-        Check(GlobalFunctions.CompileFunction(Nothing, "CInt(""x"")", False, "Calcul", Msg) Is Nothing)
-        Check(Msg <> "", "run-time error in msg")
+        Check(GlobalFunctions.CompileFunction(Nothing, "CInt(""x"")", False, "Calcul", Msg) = Msg AndAlso Msg <> "", "run-time error in msg")
     End Sub
 
     Public Sub ReplaceAccodanceOnARow()
