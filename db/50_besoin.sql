@@ -88,11 +88,15 @@ RETURNS timestamp LANGUAGE sql STABLE AS $$
     WHERE SOLDE < 0
 $$;
 
--- An order line of an article that asks questions gets them, unanswered, for Config to show.
+-- An order line of an article that asks questions gets them, for Config to show, answered with their
+-- plain default (a "Choix" one as Config reads it: True for true, vrai or oui, else False); a default
+-- formula ({CF_...}) is left to Config.
 CREATE FUNCTION LG_GLOBALE_QUESTIONS() RETURNS trigger LANGUAGE plpgsql AS $$
 BEGIN
-    INSERT INTO LG_GLOBALE_CONFIGURE (LG_GLOBALE, VARIABLE, ID_CONFIGURABLE, GROUPE, ORDRE, COMMENTAIRE)
-    SELECT NEW.LG_GLOBALE, C.VARIABLE, C.ID, C.GROUPE, C.ORDRE, C.COMMENTAIRE
+    INSERT INTO LG_GLOBALE_CONFIGURE (LG_GLOBALE, VARIABLE, ID_CONFIGURABLE, GROUPE, ORDRE, COMMENTAIRE, VALEUR)
+    SELECT NEW.LG_GLOBALE, C.VARIABLE, C.ID, C.GROUPE, C.ORDRE, C.COMMENTAIRE,
+           CASE WHEN C.TYPE = 'Choix' THEN CASE WHEN lower(trim(C.DEFAUT)) IN ('true', 'vrai', 'oui') THEN 'True' ELSE 'False' END
+                WHEN C.DEFAUT NOT LIKE '%{%' THEN C.DEFAUT END
     FROM ARTICLE_CONFIGURABLE C WHERE C.ARTICLE = NEW.ARTICLE
     ON CONFLICT DO NOTHING;
     RETURN NULL;
@@ -128,7 +132,7 @@ INSERT INTO SYS_ACTION_PARAM2 (ID_ACTION, PARAMETRE, VALEUR) VALUES
 
 -- Demo: a gate whose width is asked when it is ordered. Each of its two leaves is half that width
 -- long ({CF_LARGEUR}), and takes twice its parent's length in tube plus two metres of posts
--- ({PARENT_LONGUEUR}). Ordered: two gates of 3000 mm.
+-- ({PARENT_LONGUEUR}). Ordered: two gates of the default width, 3000 mm.
 INSERT INTO ARTICLE (ARTICLE, DESIGNATION, TYPE, FAMILLE, UNITE_STOCK, COEFF_PERTE, STOCK_MINI) VALUES
     ('PORTAIL', 'Portail deux vantaux', 'Produit fini', NULL, 'U', 1, 0),
     ('VANTAIL', 'Vantail de portail', 'Sous-ensemble', NULL, 'U', 1, 0);
@@ -142,4 +146,3 @@ INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, TIERS, REF_INTERNE, DESIGNATION_AD1, DEV
     ('5e9d1c2a-0000-4000-8000-000000000002', 'Commande', 'DURAND', 'CC00002', 'Cycles Durand', 'EUR', '2030-07-01', 'dbo', '2030-06-01', 0);
 INSERT INTO LG_GLOBALE (LG_GLOBALE, ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK, NOMBRE_BRUT_SP, BESOIN_BRUT_SP, A_CALCULER, BLOQUE) VALUES
     ('5e9d1c2a-0000-4000-8000-000000000021', '5e9d1c2a-0000-4000-8000-000000000002', 1, 'PORTAIL', 'MAG', 2, 2, 2, 1, 0);
-UPDATE LG_GLOBALE_CONFIGURE SET VALEUR = '3000' WHERE LG_GLOBALE = '5e9d1c2a-0000-4000-8000-000000000021' AND VARIABLE = 'LARGEUR';
