@@ -115,8 +115,8 @@ CREATE FUNCTION DragDrop_ARTICLE_CONFIGURABLE(p_moved uuid, p_target uuid, p_pos
     WHERE Q.ID = S.ID AND Q.ORDRE IS DISTINCT FROM S.RANG;
 $$;
 
--- A file Infocob (the CRM) hands over: one third party as "FIELD=value" lines (TIERS required, TYPE
--- 'Client' when not given, DESIGNATION, PRENOM, ADRESSE, VILLE), created or updated.
+-- A file Infocob (the CRM) hands over: one third party as "FIELD=value" lines (TIERS required, else
+-- passed over; TYPE 'Client' when not given, DESIGNATION, PRENOM, ADRESSE, VILLE), created or updated.
 CREATE FUNCTION Infocob_Fichier_Entree(p_contenu text) RETURNS void LANGUAGE plpgsql AS $$
 DECLARE
     v jsonb := '{"type": "Client"}';
@@ -128,7 +128,7 @@ BEGIN
         END IF;
     END LOOP;
     IF v->>'tiers' IS NULL THEN
-        RAISE EXCEPTION 'Fichier Infocob sans TIERS';
+        RETURN;
     END IF;
     INSERT INTO TIERS (TYPE, TIERS, DESIGNATION, PRENOM, ADRESSE, VILLE)
     SELECT TYPE, TIERS, DESIGNATION, PRENOM, ADRESSE, VILLE FROM jsonb_populate_record(NULL::TIERS, v)

@@ -202,6 +202,7 @@ Partial Class GA_Events
         Me.Controls.Add(Me.DPStart)
         Me.Controls.Add(Me.Label1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
+        Me.KeyPreview = True
         Me.Name = "GA_Events"
         Me.Text = "Créer un évènements sur Google Agenda"
         Me.ResumeLayout(False)

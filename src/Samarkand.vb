@@ -518,7 +518,7 @@ Public Class Samarkand
 
     Private Sub GetPerso()
         Dim FileDefaut As String = Application.StartupPath & "\Fonction Perso.DLL"
-        Dim FileToLoad = GlobalFunctions.Pold.GetParameter("Répertoire Fonction Perso") & "\Fonction perso.dll"
+        Dim FileToLoad = GlobalFunctions.Pold.GetParameter("Répertoire Fonction Perso") & "\Fonction Perso.DLL"
 
         If File.Exists(FileToLoad) Then
             If File.Exists(FileDefaut) Then
@@ -626,7 +626,7 @@ Public Class Samarkand
         Tps_Infocob.Stop()
         If _Filename_Infocob = "" Then
             _Filename_Infocob = GlobalFunctions.Pold.GetParameter(Par1, "Mes Documents\Transfert Infocob Sequoia.txt")
-            _Filename_Infocob = _Filename_Infocob.ToLower.Replace("mes documents", My.Computer.FileSystem.SpecialDirectories.MyDocuments).Replace("my documents", My.Computer.FileSystem.SpecialDirectories.MyDocuments)
+            _Filename_Infocob = RegularExpressions.Regex.Replace(_Filename_Infocob, "(?i)m(es|y) documents", My.Computer.FileSystem.SpecialDirectories.MyDocuments)
         End If
         If File.Exists(_Filename_Infocob) Then
             Try

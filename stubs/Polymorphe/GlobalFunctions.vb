@@ -141,9 +141,13 @@ Namespace PolymorpheRévolution
             Next
         End Sub
 
-        ''' <summary>Keeps the files for the next mail sent.</summary>
+        ''' <summary>Keeps a copy of the files for the next mail sent, as the open mail takes them: the next export clears its PDFs.</summary>
         Public Shared Sub AddMail(Files() As String)
-            _PendingAttachments.AddRange(Files)
+            For Each F In Files.Where(Function(X) IO.File.Exists(X))
+                Dim Copy = IO.Path.Combine(IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N"))).FullName, IO.Path.GetFileName(F))
+                IO.File.Copy(F, Copy)
+                _PendingAttachments.Add(Copy)
+            Next
         End Sub
 
         Private Shared Function Settings() As Dictionary(Of String, String)

@@ -32,6 +32,12 @@ Namespace PolymorpheRévolution
             ShowStrips(Me, _External, Strips)
         End Sub
 
+        ''' <summary>The panel that holds the menu takes the height of the menu and of the strips under it.</summary>
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            If Parent IsNot Nothing Then Parent.Height = Controls.Cast(Of Control).Sum(Function(C) C.Height)
+        End Sub
+
         ''' <summary>Puts the tool strips of the loaded content under a menu, in place of the ones shown before.</summary>
         Friend Shared Sub ShowStrips(Host As Control, ByRef External As ToolStrip(), Strips As ToolStrip())
             If External IsNot Nothing Then

@@ -155,8 +155,7 @@ Namespace PolymorpheRévolution
             Sp.Controls.Find("Pnl_Tc", True)(0).Controls.Add(G)
             Sp.Text = Param(Sl, "FileName")
             LastLoadObject = G
-            Sp.Show()
-            G.LoadData(Sl)
+            If G.LoadData(Sl) Then Sp.Show() Else Sp.Dispose()
         End Sub
 
         Private Sub RunSequoiaFunction(Name As String, Values As String)
