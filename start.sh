@@ -8,10 +8,13 @@ data=${SEQUOIA_DATA:-$here/.data}
 dotnet build "$here/src/Sequoia.vbproj" -nologo -v q
 bash "$here/stubs/sqlserver/start.sh" "$data"
 printf '\n\n127.0.0.1,54329/SQPX_DEMO\n' > "$out/Config.txt"
+# The download server of the data set of the version (setting FtpSequoia, 127.0.0.1:8026).
+bash "$here/stubs/download/serve.sh" & srv=$!
+trap 'kill $srv' EXIT
 # The mail sink behind parameter "Serveur SMTP" (127.0.0.1:8025), when python3-aiosmtpd is there.
 if /usr/bin/python3 -c 'import aiosmtpd' 2>/dev/null; then
   /usr/bin/python3 -m aiosmtpd -n -l 127.0.0.1:8025 -c aiosmtpd.handlers.Mailbox "$data/mail" & sink=$!
-  trap 'kill $sink' EXIT
+  trap 'kill $srv $sink' EXIT
 fi
 export MONO_IOMAP=all MONO_WINFORMS_XIM_STYLE=disabled
 cd "$out"

@@ -41,6 +41,15 @@ CREATE TABLE POLYMORPHE3 (
     LIEN citext
 );
 
+-- The colours of the screens, per user; the users '__MODELE__…' are the models that the data set
+-- of each version brings (Samarkand.DownloadXmlDataForSequoia).
+CREATE TABLE SYS_COULEUR (
+    UTILISATEUR citext NOT NULL,
+    ELEMENT citext NOT NULL,
+    COULEUR integer,
+    PRIMARY KEY (UTILISATEUR, ELEMENT)
+);
+
 INSERT INTO POLYMORPHE3 (ID, LIBELLE, TABLE_MAIN, FILTRE, TRI, ID_PARENT, LIEN) VALUES
     ('ARTICLE', 'Articles', 'ARTICLE', NULL, 'ARTICLE', NULL, NULL),
     ('NOMENCLATURE', 'Nomenclature', 'NOMENCLATURE', NULL, 'SOUS_ORDRE', 'ARTICLE', 'ARTICLE¶ARTICLE'),

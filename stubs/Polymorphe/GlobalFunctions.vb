@@ -182,7 +182,7 @@ Namespace PolymorpheRévolution
 
         Public Shared ReadOnly Property FtpSequoia As String
             Get
-                Return If(GetConfigElement("FtpSequoia") = "", "ftp://127.0.0.1", GetConfigElement("FtpSequoia"))
+                Return If(GetConfigElement("FtpSequoia") = "", "http://127.0.0.1:8026", GetConfigElement("FtpSequoia"))
             End Get
         End Property
 

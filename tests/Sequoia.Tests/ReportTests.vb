@@ -153,6 +153,36 @@ Public Class ReportTests
         Next
     End Sub
 
+    ''' <summary>A report added to the mail goes with the next one sent, though that one's export clears the PDFs of the program's folder.</summary>
+    Public Sub AReportAddedToTheMailGoesWithTheNextMail()
+        Dim L As New TcpListener(Net.IPAddress.Loopback, 0)
+        L.Start()
+        Pold.SetParameter("Serveur SMTP", "127.0.0.1:" & CType(L.LocalEndpoint, Net.IPEndPoint).Port)
+        Report("FileName", "essai.rpt", "PDFName", "Annexe", "ParamLink", "NomÐDURANDÐFalse¥").Cmnu_AddMail.PerformClick()
+        Dim Mail = Task.Run(Function() Sink(L))
+        Report("FileName", "essai.rpt", "DirectSend", "True", "MailDestinataire", "client@example.com", "PDFName", "Fiche", "ParamLink", "NomÐDURANDÐFalse¥")
+        Check(Mail.Wait(10000), "no mail")
+        L.Stop()
+        Check(Mail.Result.Contains("Fiche.pdf") And Mail.Result.Contains("Annexe.pdf"), Mail.Result)
+    End Sub
+
+    ''' <summary>A report action run in a direct mode leaves no window; a preview opens the viewer.</summary>
+    Public Sub ADirectReportActionOpensNoWindow()
+        Pold.ExecuteQuery("INSERT INTO SYS_ACTION2 (ID, LIBELLE, TYPE) VALUES ('5e9d1c2a-0000-4000-8000-0000000000e1', 'Directe', 'Etat'), ('5e9d1c2a-0000-4000-8000-0000000000e2', 'Aperçu', 'Etat');
+            INSERT INTO SYS_ACTION_PARAM2 (ID_ACTION, PARAMETRE, VALEUR) VALUES ('5e9d1c2a-0000-4000-8000-0000000000e1', 'FileName', 'essai.rpt'),
+                ('5e9d1c2a-0000-4000-8000-0000000000e1', 'DirectPrint', 'True'), ('5e9d1c2a-0000-4000-8000-0000000000e2', 'FileName', 'essai.rpt');
+            INSERT INTO SYS_ACTION_USER (ID_ACTION) VALUES ('5e9d1c2a-0000-4000-8000-0000000000e1')")
+        Dim Pols As New Polymorphes, Printed = ReportDocument.Printed.Count
+        Dim Panels = Function() Application.OpenForms.OfType(Of Sequoia.SecondPanel).ToList
+        Pols.TestActionForUser()
+        Same(Printed + 1, ReportDocument.Printed.Count)
+        Same(0, Panels().Count, "no empty window")
+        Pold.ExecuteQuery("INSERT INTO SYS_ACTION_USER (ID_ACTION) VALUES ('5e9d1c2a-0000-4000-8000-0000000000e2')")
+        Pols.TestActionForUser()
+        Same(1, Panels().Count, "the viewer")
+        Panels()(0).Close()
+    End Sub
+
     ''' <summary>Takes one SMTP session and returns what came after DATA.</summary>
     Private Shared Function Sink(L As TcpListener) As String
         Using C = L.AcceptTcpClient(), S = C.GetStream(), R As New StreamReader(S), W As New StreamWriter(S) With {.AutoFlush = True, .NewLine = vbCrLf}

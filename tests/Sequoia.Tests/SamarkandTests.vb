@@ -237,8 +237,9 @@ End Class"
 
     Public Sub PersonalFunctionsAreLoadedFromTheirFolderAndCalled()
         Dim Folder = Path.Combine(Path.GetTempPath, "s4perso")
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         Directory.CreateDirectory(Folder)
-        BuildPerso(Path.Combine(Folder, "Fonction perso.dll"))
+        BuildPerso(Path.Combine(Folder, "Fonction Perso.DLL"))
         Dim Installed = Path.Combine(Application.StartupPath, "Fonction Perso.DLL"), Log = Path.Combine(Application.StartupPath, "perso.log")
         File.WriteAllText(Installed, "ancienne version")
         File.SetLastWriteTime(Installed, New Date(2000, 1, 1))
@@ -300,6 +301,43 @@ End Class"
         End Try
     End Sub
 
+    ''' <summary>The default exchange file, under "Mes Documents", is found with the case of its name.</summary>
+    Public Sub TheDefaultInfocobFileIsFoundInMyDocuments()
+        Dim Exchange = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Transfert Infocob Sequoia.txt")
+        Db.SetParameter("Infocob:Liaison Infocob Sequoia Active", "True")
+        Db.ExecuteQuery("DELETE FROM SYS_PARAMETRE WHERE SYS_PARAMETRE = 'Infocob: Fichier Echange Infocob Sequoia'")
+        Open()
+        Try
+            File.WriteAllText(Exchange, "TIERS" & vbCrLf & "TIERS = 'DURAND'" & vbCrLf)
+            Check(WaitFor(Function() Not File.Exists(Exchange)), "the exchange file is consumed")
+            Same("DURAND", Column(S.P.CurrentPolymorphe, "TIERS"))
+        Finally
+            Db.SetParameter("Infocob:Liaison Infocob Sequoia Active", "False")
+            Close()
+            File.Delete(Exchange)
+        End Try
+    End Sub
+
+    ''' <summary>An entry file without TIERS is passed over, the others are entered and the exchange file is consumed once.</summary>
+    Public Sub AnInfocobEntryWithoutTiersIsPassedOver()
+        Dim Folder = Path.Combine(Path.GetTempPath, "s4infocob")
+        Directory.CreateDirectory(Folder)
+        Dim Exchange = Path.Combine(Folder, "transfert.txt"), Without = Path.Combine(Folder, "sans.txt"), Entry = Path.Combine(Folder, "tiers6.txt")
+        File.WriteAllText(Without, "DESIGNATION=Sans code" & vbCrLf)
+        File.WriteAllText(Entry, "TIERS=S4_INFOCOB6" & vbCrLf)
+        Db.SetParameter("Infocob:Liaison Infocob Sequoia Active", "True")
+        Db.SetParameter("Infocob: Fichier Echange Infocob Sequoia", Exchange)
+        Open()
+        Try
+            File.WriteAllText(Exchange, "TIERS" & vbCrLf & "TIERS = 'S4_INFOCOB6'" & vbCrLf & vbCrLf & Without & vbCrLf & Entry & vbCrLf)
+            Check(WaitFor(Function() Not File.Exists(Exchange)), "the exchange file is consumed")
+            Same("S4_INFOCOB6", Column(S.P.CurrentPolymorphe, "TIERS"))
+        Finally
+            Db.SetParameter("Infocob:Liaison Infocob Sequoia Active", "False")
+            Close()
+        End Try
+    End Sub
+
     Public Sub OpeningRunsAutoStartAndItsSettingsAndClosingRunsAutoExit()
         Db.ExecuteQuery("CREATE OR REPLACE FUNCTION AutoStart() RETURNS void LANGUAGE sql AS $$ INSERT INTO SYS_PARAMETRE VALUES ('S4 AutoStart', 'fait') ON CONFLICT DO NOTHING $$;
             CREATE OR REPLACE FUNCTION AutoExit() RETURNS void LANGUAGE sql AS $$ INSERT INTO SYS_PARAMETRE VALUES ('S4 AutoExit', 'fait') ON CONFLICT DO NOTHING $$")
@@ -341,31 +379,39 @@ End Class"
         End Try
     End Sub
 
+    ''' <summary>
+    ''' At the first start on a base, the data set of this version comes from the download server that
+    ''' FtpSequoia names by default (stubs/download, started as start.sh does): its rows are added or
+    ''' updated, and the colour models replace the old ones.
+    ''' </summary>
     Public Sub ThePublishedDataSetOfThisVersionIsSavedIntoItsTables()
-        Dim Folder = Path.Combine(Path.GetTempPath, "s4ftp")
-        Directory.CreateDirectory(Folder)
-        Db.ExecuteQuery("INSERT INTO SYS_LISTE (SYS_LISTE, VALEUR, CODIFICATION_TEXTE) VALUES ('S4_LISTE', 'A', 'ancien')")
-        Dim Ds As New DataSet
-        Dim Et = Ds.Tables.Add("SYS_LISTE_ET")
-        Et.Columns.Add("SYS_LISTE_ET")
-        Et.Rows.Add("S4_LISTE")
-        Dim L = Ds.Tables.Add("SYS_LISTE")
-        L.Columns.Add("SYS_LISTE")
-        L.Columns.Add("VALEUR")
-        L.Columns.Add("CODIFICATION_TEXTE")
-        L.Rows.Add("S4_LISTE", "A", "Alpha")
-        L.Rows.Add("S4_LISTE", "B", "Beta")
-        Ds.WriteXml(Path.Combine(Folder, "UpdateDataForSequoia_" & Application.ProductVersion.Replace(".", "_") & ".xml"), XmlWriteMode.WriteSchema)
-        Db.ExecuteQuery("DELETE FROM SYS_PARAMETRE WHERE SYS_PARAMETRE = 'DownloadXmlDataForSequoia'")
-        GlobalFunctions.SetConfigElement("FtpSequoia", New Uri(Folder).AbsoluteUri)
-        Open()
+        Dim Server = Process.Start("bash", """" & Path.Combine(Application.StartupPath, "../../../../../stubs/download/serve.sh") & """")
         Try
-            Check(WaitFor(Function() Db.GetParameter("DownloadXmlDataForSequoia") = Application.ProductVersion), "downloaded")
-            Check(WaitFor(Function() Scalar("SELECT string_agg(VALEUR || ' ' || CODIFICATION_TEXTE, ',' ORDER BY VALEUR) FROM SYS_LISTE WHERE SYS_LISTE = 'S4_LISTE'") = "A Alpha,B Beta"), "saved")
-            Same("1", Scalar("SELECT COUNT(*) FROM SYS_LISTE_ET WHERE SYS_LISTE_ET = 'S4_LISTE'"))
-        Finally
+            Check(WaitFor(Function()
+                              Try
+                                  Using C As New Net.Sockets.TcpClient("127.0.0.1", 8026)
+                                      Return True
+                                  End Using
+                              Catch
+                                  Return False
+                              End Try
+                          End Function), "the download server")
+            Db.ExecuteQuery("INSERT INTO SYS_LISTE (SYS_LISTE, VALEUR, CODIFICATION_TEXTE) VALUES ('PolyQueryEditor Modèles', 'Articles', 'ancien') ON CONFLICT (SYS_LISTE, VALEUR) DO UPDATE SET CODIFICATION_TEXTE = 'ancien';
+                INSERT INTO SYS_COULEUR (UTILISATEUR, ELEMENT, COULEUR) VALUES ('__MODELE__Ancien', 'Fond', 0);
+                DELETE FROM SYS_PARAMETRE WHERE SYS_PARAMETRE = 'DownloadXmlDataForSequoia'")
             GlobalFunctions.SetConfigElement("FtpSequoia", "")
-            Close()
+            Open()
+            Try
+                Check(WaitFor(Function() Db.GetParameter("DownloadXmlDataForSequoia") = Application.ProductVersion), "downloaded")
+                Check(WaitFor(Function() Scalar("SELECT string_agg(UTILISATEUR || ' ' || ELEMENT, ',' ORDER BY UTILISATEUR, ELEMENT) FROM SYS_COULEUR") = "__MODELE__Classique Fond,__MODELE__Classique Sélection,__MODELE__Sombre Fond,__MODELE__Sombre Sélection"), "saved")
+                Same("Articles SELECT ARTICLE, DESIGNATION FROM ARTICLE ORDER BY ARTICLE,Clients SELECT TIERS, DESIGNATION, VILLE FROM TIERS WHERE TYPE = 'Client' ORDER BY TIERS",
+                     Scalar("SELECT string_agg(VALEUR || ' ' || CODIFICATION_TEXTE, ',' ORDER BY VALEUR) FROM SYS_LISTE WHERE SYS_LISTE = 'PolyQueryEditor Modèles'"))
+                Same("2", Scalar("SELECT COUNT(*) FROM SYS_LISTE_ET WHERE SYS_LISTE_ET LIKE 'PolyQueryEditor%'"))
+            Finally
+                Close()
+            End Try
+        Finally
+            If Not Server.HasExited Then Server.Kill()
         End Try
     End Sub
 
