@@ -481,8 +481,8 @@ Partial Public Class Gutemberg
 
         Pols.StatusInformation.Text = "Création du Fichier PDF"
         Cursor.Current = Cursors.WaitCursor
-        ' Every PDF in the startup folder is deleted before the export, so only this export and
-        ' its linked documents are attached.
+        ' Every PDF in the startup folder is deleted before the export, so no older export is
+        ' attached; the reports added to the mail were kept by AddMail.
         ClearPDF()
 
         Dim LongName As String
