@@ -12,9 +12,12 @@ Namespace PolymorpheRévolution
         Private _OldValue As Object
         Private _DragRows As List(Of DataRow)
         Private _DragStart As Point
+        Private _NewRowColumn As Integer = -1
+        Friend ReadOnly _Pending As New List(Of Action)
+        Friend Shared ReadOnly NewRowEditing As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
         Public Sub New()
-            Dg = New DataGridView With {.Dock = DockStyle.Fill, .AllowUserToDeleteRows = False, .AllowDrop = True,
+            Dg = New Grid With {.Owner = Me, .Dock = DockStyle.Fill, .AllowUserToDeleteRows = False, .AllowDrop = True,
                 .SelectionMode = DataGridViewSelectionMode.RowHeaderSelect}
             Controls.Add(Dg)
         End Sub
@@ -24,8 +27,16 @@ Namespace PolymorpheRévolution
                 Return _Dt
             End Get
             Set(value As DataTable)
+                ' Mono's grid would go on adding a row begun over the next table, taking its last row for it.
+                Dim V = NewRowBegun()
+                If V IsNot Nothing Then
+                    Dg.AllowUserToAddRows = False
+                    V.CancelEdit()
+                    NewRowEditing?.SetValue(Dg, False)
+                End If
                 _Dt = value
                 Dg.DataSource = value
+                If V IsNot Nothing Then Dg.AllowUserToAddRows = True
             End Set
         End Property
 
@@ -78,20 +89,81 @@ Namespace PolymorpheRévolution
             _OldValue = If(Dr Is Nothing, DBNull.Value, Dr(Dg.Columns(e.ColumnIndex).DataPropertyName))
         End Sub
 
+        ''' <summary>The row the grid has begun, when it is the current one.</summary>
+        Private Function NewRowBegun() As DataRowView
+            Dim V = If(Dg.CurrentRow Is Nothing, Nothing, TryCast(Dg.CurrentRow.DataBoundItem, DataRowView))
+            Return If(V IsNot Nothing AndAlso V.IsNew, V, Nothing)
+        End Function
+
         Private Sub Dg_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles Dg.CellEndEdit
+            Dim V = NewRowBegun()
+            If V IsNot Nothing Then
+                ' Mono's grid ends the edit of a row it has begun by adding that row to the table and beginning
+                ' the next one, which an empty key fails and a row added or a table reloaded meanwhile confuses:
+                ' the grid has no new row until the row begun is validated, once the grid is done.
+                Dg.AllowUserToAddRows = False
+                Dim OldValue = _OldValue
+                Dim Pending As Action = Nothing
+                Pending = Sub()
+                              If _Pending.Remove(Pending) Then EndNewRowEdit(V, e.ColumnIndex, OldValue)
+                          End Sub
+                _Pending.Add(Pending)
+                BeginInvoke(Pending)
+                Return
+            End If
+            ValidateValue(e.ColumnIndex, _OldValue)
+        End Sub
+
+        ''' <summary>Validates the value typed in the row begun V; once V is in the table, the grid begins its next row.</summary>
+        Private Sub EndNewRowEdit(V As DataRowView, Column As Integer, OldValue As Object)
+            If IsDisposed Then Return
+            Dim Back = Dg.CurrentCellAddress
+            Try
+                Dg.CurrentCell = Dg(Column, Dg.RowCount - 1)
+                ValidateValue(Column, OldValue)
+            Catch ex As Exception
+                GlobalFunctions.PolyStatusAlert(ex.Message)
+            End Try
+            If V.Row.RowState = DataRowState.Detached Then
+                If Back.X >= 0 AndAlso Back.Y >= 0 AndAlso Back.Y < Dg.RowCount Then Dg.CurrentCell = Dg(Back.X, Back.Y)
+                Dg.AllowUserToAddRows = True
+                Return
+            End If
+            ' Adding V to the table gave the grid one row more: its rows are made again from the table.
+            CType(Dg.BindingContext(Dg.DataSource), CurrencyManager).Refresh()
+            ReopenNewRow(If(Back.X >= 0, Back.X, Column))
+        End Sub
+
+        ''' <summary>Ends the edit of the grid, and validates at once a row begun.</summary>
+        Friend Sub EndEdit()
+            Dg.EndEdit()
+            For Each Pending In _Pending.ToList
+                Pending.Invoke()
+            Next
+        End Sub
+
+        ''' <summary>Mono's grid takes its last row for the row it has begun (over a table reloaded too) until
+        ''' that edit is cancelled there; the grid then begins its next row.</summary>
+        Private Sub ReopenNewRow(Column As Integer)
+            Dg.CurrentCell = Dg(Column, Dg.RowCount - 1)
+            Dg.AllowUserToAddRows = True
+            Dg.CancelEdit()
+        End Sub
+
+        Private Sub ValidateValue(Column As Integer, OldValue As Object)
             Dim Dr = CurrentDr
             If Dr Is Nothing Then Return
-            Dim Field = Dg.Columns(e.ColumnIndex).DataPropertyName
+            Dim Field = Dg.Columns(Column).DataPropertyName
             Dim NewValue As Object = Dr(Field)
-            If NewValue.Equals(_OldValue) Then Return
-            Dr(Field) = _OldValue
+            If NewValue.Equals(OldValue) Then Return
+            Dr(Field) = OldValue
             Pol.DontSaveNewValue = False
             Pol.Pols.OnBeforeValueValidate(Me, NewValue)
             If Pol.DontSaveNewValue Then Return
             Dr(Field) = NewValue
-            Dr.EndEdit()
-            ValidateDrUnder()
             Try
+                Dr.EndEdit()
+                ValidateDrUnder()
                 GlobalFunctions.Pold.SaveDatarow(Dr)
             Catch ex As Exception
                 GlobalFunctions.PolyStatusAlert(ex.Message)
@@ -166,8 +238,57 @@ Namespace PolymorpheRévolution
 #End Region
 
         Private Sub Dg_CurrentCellChanged(sender As Object, e As EventArgs) Handles Dg.CurrentCellChanged
+            ' Going to its new row, Mono's grid begins a row of the table and removes the new one while it is
+            ' current, which moves it to the row above and so ends the row begun: the grid leaves its new row
+            ' first (for the row above, or none when it is empty), then goes to the row begun.
+            If Dg.CurrentRow IsNot Nothing AndAlso Dg.CurrentRow.Index = Dg.NewRowIndex AndAlso Dg.CurrentRow.DataBoundItem Is Nothing Then
+                _NewRowColumn = Dg.CurrentCellAddress.X
+                Dg.CurrentCell = If(Dg.NewRowIndex > 0, Dg(_NewRowColumn, Dg.NewRowIndex - 1), Nothing)
+                Return
+            End If
             RaiseEvent CurrentRowChanged()
         End Sub
+
+        ''' <summary>In a grid that was empty, the row begun is current on its first column: back to the column left.</summary>
+        Private Sub Dg_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles Dg.UserAddedRow
+            If _NewRowColumn >= 0 AndAlso Dg.CurrentCellAddress.X <> _NewRowColumn Then
+                Dg.AllowUserToAddRows = False
+                Dg.CurrentCell = Dg(_NewRowColumn, Dg.RowCount - 1)
+                Dg.AllowUserToAddRows = True
+            End If
+            _NewRowColumn = -1
+        End Sub
+    End Class
+
+    ''' <summary>The grid of a PolyGrid. Mono's grid, leaving the row it has begun, cancels it and begins
+    ''' another in its new row, which the move then tries to add to the table: the row begun is validated if
+    ''' it was being edited, else cancelled, and the grid has its new row again, before it moves.</summary>
+    Friend Class Grid
+        Inherits DataGridView
+        Friend Owner As PolyGrid
+
+        Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+            Dim V = If(CurrentRow Is Nothing, Nothing, TryCast(CurrentRow.DataBoundItem, DataRowView))
+            If V IsNot Nothing AndAlso V.IsNew AndAlso rowIndex <> CurrentRow.Index Then
+                If IsCurrentCellInEditMode OrElse Owner._Pending.Count > 0 Then
+                    Owner.EndEdit()
+                    If IsCurrentCellInEditMode Then Return False
+                    Return SetCurrentCellAddressCore(columnIndex, Math.Min(rowIndex, RowCount - 1), setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+                End If
+                If AllowUserToAddRows AndAlso rowIndex < CurrentRow.Index Then
+                    AllowUserToAddRows = False
+                    V.CancelEdit()
+                    PolyGrid.NewRowEditing?.SetValue(Me, False)
+                    AllowUserToAddRows = True
+                End If
+            ElseIf V IsNot Nothing AndAlso V.IsNew AndAlso AllowUserToAddRows AndAlso Not IsCurrentCellInEditMode Then
+                AllowUserToAddRows = False
+                Dim Done = MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+                AllowUserToAddRows = True
+                Return Done
+            End If
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        End Function
     End Class
 
     ''' <summary>A cell of a PolyGrid: its row and column index and the field it shows.</summary>

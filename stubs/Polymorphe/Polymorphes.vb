@@ -236,7 +236,7 @@ Namespace PolymorpheRévolution
         ''' <summary>Closes the open screen and its child screens.</summary>
         Public Sub Btn_Close_Click(sender As Object, e As EventArgs) Handles Btn_Close.Click
             For Each P As Polymorphe In Spc_Double.Panel1.Controls.OfType(Of Polymorphe).ToList
-                P.PgGrid.Dg.EndEdit()
+                P.PgGrid.EndEdit()
                 For Each Tp In Tc_Sp.TabPages.Cast(Of TabPage).Where(Function(x) x.Controls.Count > 0 AndAlso TypeOf x.Controls(0) Is Polymorphe).ToList
                     Tc_Sp.TabPages.Remove(Tp)
                     Tp.Dispose()

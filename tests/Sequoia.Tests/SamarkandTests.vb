@@ -74,6 +74,11 @@ Public Class SamarkandTests
         Return String.Join(",", P.CurrentDt.Rows.Cast(Of DataRow).Select(Function(R) R(Field).ToString))
     End Function
 
+    ''' <summary>The values of Field the grid shows, its new row left out.</summary>
+    Private Shared Function Shown(P As Polymorphe, Field As String) As String
+        Return String.Join(",", Enumerable.Range(0, P.PgDg.NewRowIndex).Select(Function(I) P.PgDg.Rows(I).Cells(Field).Value.ToString))
+    End Function
+
     Private Shared Function Rows(P As Polymorphe, ParamArray Keys() As String) As List(Of DataRow)
         Return Keys.Select(Function(K) P.CurrentDt.Rows.Cast(Of DataRow).First(Function(R) R.ItemArray.Contains(K))).ToList
     End Function
@@ -95,6 +100,48 @@ Public Class SamarkandTests
             Edit(Tree, -1, "COMPOSANT", "S4_SELLE")
             Same("S4_CADRE,S4_ROUE,    S4_RAYON,S4_SELLE", Column(Tree, "__ArboView"))
             Same("S4_VELO 3", String.Join(" ", Db.GetDataQuery("SELECT ARTICLE, SOUS_ORDRE FROM NOMENCLATURE WHERE COMPOSANT = 'S4_SELLE'").Rows(0).ItemArray))
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Sub NewComponentsAreShownInTheTreeWithAllItsRowsForEachArticle()
+        Db.ExecuteQuery("INSERT INTO ARTICLE (ARTICLE) VALUES ('S11_VELO'), ('S11_VIDE'), ('S11_ROUE'), ('S11_SELLE'), ('S11_CADRE');
+            INSERT INTO NOMENCLATURE (ARTICLE, SOUS_ORDRE, COMPOSANT) VALUES ('S11_VELO', 1, 'S11_ROUE')")
+        Open()
+        Try
+            Dim Articles = S.P.LoadPolymorphe("ARTICLE", "ARTICLE IN ('S11_VELO', 'S11_VIDE')")
+            Dim Tree = Child(Articles, "Arborescence")
+            Dim GoTo_ = Sub(Article As String)
+                            Articles.PgGrid.CurrentCell = GlobalPolymorphe.GetCellByRowColum(Articles.PgGrid, Articles.CurrentDt.Rows.IndexOf(Rows(Articles, Article)(0)), 0)
+                            Application.DoEvents()
+                        End Sub
+            GoTo_("S11_VELO")
+            Edit(Tree, -1, "COMPOSANT", "S11_SELLE")
+            Edit(Tree, -1, "COMPOSANT", "S11_CADRE")
+            Same("S11_ROUE,S11_SELLE,S11_CADRE", Shown(Tree, "__ArboView"))
+            Same("S11_ROUE,S11_SELLE,S11_CADRE", Scalar("SELECT string_agg(COMPOSANT, ',' ORDER BY SOUS_ORDRE) FROM NOMENCLATURE WHERE ARTICLE = 'S11_VELO'"))
+            GoTo_("S11_VIDE")
+            Same("", Shown(Tree, "__ArboView"))
+            GoTo_("S11_VELO")
+            Same("S11_ROUE,S11_SELLE,S11_CADRE", Shown(Tree, "__ArboView"))
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Sub TiersTypedOneAfterTheOtherInTheNewRowAreSavedOnceTheirKeyIsComplete()
+        Open()
+        Try
+            Dim T = S.P.LoadPolymorphe("TIERS", "TIERS LIKE 'S11\_%'")
+            Edit(T, -1, "TYPE", "Client")
+            Same("0", Scalar("SELECT COUNT(*) FROM TIERS WHERE TIERS LIKE 'S11%'"), "the row waits for its key")
+            Edit(T, -1, "TIERS", "S11_MARTIN")
+            Edit(T, -1, "TYPE", "Client")
+            Edit(T, -1, "TIERS", "S11_LEROY")
+            Same("S11_MARTIN,S11_LEROY", Shown(T, "TIERS"))
+            Same("S11_MARTIN,S11_LEROY", Column(T, "TIERS"))
+            Same("Client S11_LEROY,Client S11_MARTIN", Scalar("SELECT string_agg(TYPE || ' ' || TIERS, ',' ORDER BY TIERS) FROM TIERS WHERE TIERS LIKE 'S11%'"))
         Finally
             Close()
         End Try
