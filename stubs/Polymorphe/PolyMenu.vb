@@ -51,7 +51,11 @@ Namespace Polymorphe3
         Public Sub AutoStartAction(X As XElement)
             If X Is Nothing Then Return
             For Each A In X.Elements("Action")
-                If A.Attribute("AutoStart").Value = "1" Then Pols.RunAction(New Guid(A.Attribute("Id").Value))
+                Try
+                    If A.Attribute("AutoStart").Value = "1" Then Pols.RunAction(New Guid(A.Attribute("Id").Value))
+                Catch ex As Exception
+                    Application.OnThreadException(ex)
+                End Try
                 AutoStartAction(A)
             Next
         End Sub

@@ -105,7 +105,11 @@ Namespace PolymorpheRévolution
                 Dim Id As Guid = Dr("ID_ACTION")
                 Dr.Delete()
                 GlobalFunctions.Pold.SaveDatarow(Dr)
-                RunAction(Id)
+                Try
+                    RunAction(Id)
+                Catch ex As Exception
+                    Application.OnThreadException(ex)
+                End Try
             Next
         End Sub
 

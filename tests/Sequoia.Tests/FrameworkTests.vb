@@ -178,6 +178,25 @@ Public Class FrameworkTests
         End Try
     End Sub
 
+    Public Sub AQueuedActionThatFailsIsWrittenToErreurTxtAndTheNextOneRuns()
+        Dim Errors = Path.Combine(Application.StartupPath, "Erreur.txt")
+        If File.Exists(Errors) Then File.Delete(Errors)
+        Dim Failing = NewAction("Fonction Séquoia", 0, "Id", "Sq_Inconnue"), Perso = NewAction("Fonction Perso", 0, "Id", "Bonjour")
+        AddHandler Application.ThreadException, AddressOf Sequoia.Program.Sequoia_HandledException
+        Try
+            Queue(Failing)
+            Queue(Perso)
+            P.TestActionForUser()
+            Same("Perso Bonjour", String.Join("|", Log))
+            Check(File.ReadAllText(Errors).StartsWith("Erreur d'application-"), File.ReadAllText(Errors))
+            Same(0, CInt(Pold.GetDataScalar("SELECT COUNT(*) FROM SYS_ACTION_USER")), "the queue is emptied")
+        Finally
+            RemoveHandler Application.ThreadException, AddressOf Sequoia.Program.Sequoia_HandledException
+            Pold.ExecuteQuery("DELETE FROM SYS_ACTION2 WHERE ID IN ('" & Failing.ToString & "', '" & Perso.ToString & "')")
+            F.Close()
+        End Try
+    End Sub
+
     Public Sub AutoStartPersoFunctionRaisesExecPersoFunction()
         Dim Id = NewAction("Fonction Perso", 1, "Id", "Bonjour")
         Try
