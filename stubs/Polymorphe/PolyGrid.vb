@@ -161,6 +161,8 @@ Namespace PolymorpheRévolution
             Pol.Pols.OnBeforeValueValidate(Me, NewValue)
             If Pol.DontSaveNewValue Then Return
             Dr(Field) = NewValue
+            ' A new row waits for its key.
+            If Dr.RowState = DataRowState.Detached AndAlso Dr.Table.PrimaryKey.Any(Function(C) IsDBNull(Dr(C))) Then Return
             Try
                 Dr.EndEdit()
                 ValidateDrUnder()
