@@ -62,7 +62,10 @@ Namespace PolymorpheRévolution
                 Values.Add(If(_LinkedDr Is Nothing, DBNull.Value, _LinkedDr(L(0))))
             End If
             Dim Sql = "SELECT * FROM " & TableMain & If(W.Count > 0, " WHERE " & String.Join(" AND ", W), "") & If(Sort <> "", " ORDER BY " & Sort, "")
-            PgGrid.CurrentDt = Polymorphe3.GlobalPolymorphe.Query(Sql, TableMain, Values.ToArray)
+            Dim Dt = Polymorphe3.GlobalPolymorphe.Query(Sql, TableMain, Values.ToArray)
+            ' A row added under the parent's current row takes its link.
+            If ParentPolymorphe IsNot Nothing Then AddHandler Dt.TableNewRow, Sub(o, e) e.Row(Link.Split("¶"c)(1)) = Values(0)
+            PgGrid.CurrentDt = Dt
             PgGrid_CurrentRowChanged()
         End Sub
 

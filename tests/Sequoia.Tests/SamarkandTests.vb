@@ -209,6 +209,18 @@ Public Class SamarkandTests
         End Try
     End Sub
 
+    Public Sub ALineTypedUnderAnOrderIsSavedUnderIt()
+        Db.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE) VALUES ('5a3c4000-0000-4000-8000-000000000003', 'Devis', 'S4_LG')")
+        Open()
+        Try
+            Dim Lines = Child(S.P.LoadPolymorphe("BESOIN_EN_TETE", "REF_INTERNE = 'S4_LG'"), "Lignes")
+            Edit(Lines, -1, "ARTICLE", "ROUE")
+            Same("ROUE", Scalar("SELECT ARTICLE FROM LG_GLOBALE WHERE ET_GLOBAL = '5a3c4000-0000-4000-8000-000000000003'"))
+        Finally
+            Close()
+        End Try
+    End Sub
+
     Public Sub DragAndDropReordersThroughTheProceduresOrTheCodesOwnWay()
         Db.ExecuteQuery("INSERT INTO ARTICLE (ARTICLE) VALUES ('S4_DD');
             INSERT INTO NOMENCLATURE (ARTICLE, SOUS_ORDRE, COMPOSANT) VALUES ('S4_DD', 1, 'S4_A'), ('S4_DD', 2, 'S4_B'), ('S4_DD', 3, 'S4_C');
