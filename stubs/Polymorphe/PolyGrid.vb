@@ -14,7 +14,7 @@ Namespace PolymorpheRévolution
         Private _DragStart As Point
         Private _NewRowColumn As Integer = -1
         Friend ReadOnly _Pending As New List(Of Action)
-        Friend Shared ReadOnly NewRowEditing As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Private Shared ReadOnly NewRowEditing As Reflection.FieldInfo = GetType(DataGridView).GetField("new_row_editing", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
 
         Public Sub New()
             Dg = New Grid With {.Owner = Me, .Dock = DockStyle.Fill, .AllowUserToDeleteRows = False, .AllowDrop = True,
@@ -29,11 +29,7 @@ Namespace PolymorpheRévolution
             Set(value As DataTable)
                 ' Mono's grid would go on adding a row begun over the next table, taking its last row for it.
                 Dim V = NewRowBegun()
-                If V IsNot Nothing Then
-                    Dg.AllowUserToAddRows = False
-                    V.CancelEdit()
-                    NewRowEditing?.SetValue(Dg, False)
-                End If
+                If V IsNot Nothing Then DropNewRow(V)
                 _Dt = value
                 Dg.DataSource = value
                 If V IsNot Nothing Then Dg.AllowUserToAddRows = True
@@ -87,6 +83,13 @@ Namespace PolymorpheRévolution
         Private Sub Dg_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles Dg.CellBeginEdit
             Dim Dr = CurrentDr
             _OldValue = If(Dr Is Nothing, DBNull.Value, Dr(Dg.Columns(e.ColumnIndex).DataPropertyName))
+        End Sub
+
+        ''' <summary>Cancels the row begun V and ends the grid's new-row state; the grid has no new row until AllowUserToAddRows is set again.</summary>
+        Friend Sub DropNewRow(V As DataRowView)
+            Dg.AllowUserToAddRows = False
+            V.CancelEdit()
+            NewRowEditing?.SetValue(Dg, False)
         End Sub
 
         ''' <summary>The row the grid has begun, when it is the current one.</summary>
@@ -278,9 +281,7 @@ Namespace PolymorpheRévolution
                     Return SetCurrentCellAddressCore(columnIndex, Math.Min(rowIndex, RowCount - 1), setAnchorCellAddress, validateCurrentCell, throughMouseClick)
                 End If
                 If AllowUserToAddRows AndAlso rowIndex < CurrentRow.Index Then
-                    AllowUserToAddRows = False
-                    V.CancelEdit()
-                    PolyGrid.NewRowEditing?.SetValue(Me, False)
+                    Owner.DropNewRow(V)
                     AllowUserToAddRows = True
                 End If
             ElseIf V IsNot Nothing AndAlso V.IsNew AndAlso AllowUserToAddRows AndAlso Not IsCurrentCellInEditMode Then

@@ -51,11 +51,7 @@ Namespace Polymorphe3
         Public Sub AutoStartAction(X As XElement)
             If X Is Nothing Then Return
             For Each A In X.Elements("Action")
-                Try
-                    If A.Attribute("AutoStart").Value = "1" Then Pols.RunAction(New Guid(A.Attribute("Id").Value))
-                Catch ex As Exception
-                    Application.OnThreadException(ex)
-                End Try
+                If A.Attribute("AutoStart").Value = "1" Then Pols.RunAction(New Guid(A.Attribute("Id").Value))
                 AutoStartAction(A)
             Next
         End Sub

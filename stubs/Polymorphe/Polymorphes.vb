@@ -105,11 +105,7 @@ Namespace PolymorpheRévolution
                 Dim Id As Guid = Dr("ID_ACTION")
                 Dr.Delete()
                 GlobalFunctions.Pold.SaveDatarow(Dr)
-                Try
-                    RunAction(Id)
-                Catch ex As Exception
-                    Application.OnThreadException(ex)
-                End Try
+                RunAction(Id)
             Next
         End Sub
 
@@ -125,20 +121,25 @@ Namespace PolymorpheRévolution
             Return If(Sl.Contains(Key), Sl(Key).ToString, "")
         End Function
 
+        ''' <summary>Runs an action; an error goes to the program's handler (Erreur.txt), from the menu, the queue or the start alike.</summary>
         Friend Sub RunAction(Id As Guid)
-            Dim Dt = Polymorphe3.GlobalPolymorphe.Query("SELECT TYPE FROM SYS_ACTION2 WHERE ID = @p0", "SYS_ACTION2", Id)
-            If Dt.Rows.Count = 0 Then Return
-            Dim Sl = ActionParams(Id)
-            Select Case Dt.Rows(0)("TYPE").ToString
-                Case "Polymorphe"
-                    LoadPolymorphe(Param(Sl, "Id"), Param(Sl, "Where"))
-                Case "Etat"
-                    LoadReport(Sl)
-                Case "Fonction Séquoia"
-                    RunSequoiaFunction(Param(Sl, "Id"), Param(Sl, "Parameter"))
-                Case "Fonction Perso"
-                    OnExecPersoFunction(Param(Sl, "Id"))
-            End Select
+            Try
+                Dim Dt = Polymorphe3.GlobalPolymorphe.Query("SELECT TYPE FROM SYS_ACTION2 WHERE ID = @p0", "SYS_ACTION2", Id)
+                If Dt.Rows.Count = 0 Then Return
+                Dim Sl = ActionParams(Id)
+                Select Case Dt.Rows(0)("TYPE").ToString
+                    Case "Polymorphe"
+                        LoadPolymorphe(Param(Sl, "Id"), Param(Sl, "Where"))
+                    Case "Etat"
+                        LoadReport(Sl)
+                    Case "Fonction Séquoia"
+                        RunSequoiaFunction(Param(Sl, "Id"), Param(Sl, "Parameter"))
+                    Case "Fonction Perso"
+                        OnExecPersoFunction(Param(Sl, "Id"))
+                End Select
+            Catch ex As Exception
+                Application.OnThreadException(ex)
+            End Try
         End Sub
 
         Friend Shared Function ProgramType(Name As String) As Type
