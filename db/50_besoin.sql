@@ -90,9 +90,13 @@ $$;
 
 -- An order line of an article that asks questions gets them, for Config to show, answered with their
 -- plain default (a "Choix" one as Config reads it: True for true, vrai or oui, else False); a default
--- formula ({CF_...}) is left to Config.
+-- formula ({CF_...}) is left to Config. A line whose article changes gets those of its new article.
 CREATE FUNCTION LG_GLOBALE_QUESTIONS() RETURNS trigger LANGUAGE plpgsql AS $$
 BEGIN
+    IF TG_OP = 'UPDATE' THEN
+        IF OLD.ARTICLE IS NOT DISTINCT FROM NEW.ARTICLE THEN RETURN NULL; END IF;
+        DELETE FROM LG_GLOBALE_CONFIGURE WHERE LG_GLOBALE = NEW.LG_GLOBALE;
+    END IF;
     INSERT INTO LG_GLOBALE_CONFIGURE (LG_GLOBALE, VARIABLE, ID_CONFIGURABLE, GROUPE, ORDRE, COMMENTAIRE, VALEUR)
     SELECT NEW.LG_GLOBALE, C.VARIABLE, C.ID, C.GROUPE, C.ORDRE, C.COMMENTAIRE,
            CASE WHEN C.TYPE = 'Choix' THEN CASE WHEN lower(trim(C.DEFAUT)) IN ('true', 'vrai', 'oui') THEN 'True' ELSE 'False' END
@@ -101,7 +105,7 @@ BEGIN
     ON CONFLICT DO NOTHING;
     RETURN NULL;
 END $$;
-CREATE TRIGGER LG_GLOBALE_QUESTIONS AFTER INSERT ON LG_GLOBALE FOR EACH ROW EXECUTE FUNCTION LG_GLOBALE_QUESTIONS();
+CREATE TRIGGER LG_GLOBALE_QUESTIONS AFTER INSERT OR UPDATE OF ARTICLE ON LG_GLOBALE FOR EACH ROW EXECUTE FUNCTION LG_GLOBALE_QUESTIONS();
 
 -- The system flow and third party of the single-article explosion, and the flow of the forecast
 -- manufacturing orders, as the program creates them when missing.

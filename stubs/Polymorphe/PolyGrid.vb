@@ -93,7 +93,7 @@ Namespace PolymorpheRévolution
         End Sub
 
         ''' <summary>The row the grid has begun, when it is the current one.</summary>
-        Private Function NewRowBegun() As DataRowView
+        Friend Function NewRowBegun() As DataRowView
             Dim V = If(Dg.CurrentRow Is Nothing, Nothing, TryCast(Dg.CurrentRow.DataBoundItem, DataRowView))
             Return If(V IsNot Nothing AndAlso V.IsNew, V, Nothing)
         End Function
@@ -117,12 +117,13 @@ Namespace PolymorpheRévolution
             ValidateValue(e.ColumnIndex, _OldValue)
         End Sub
 
-        ''' <summary>Validates the value typed in the row begun V; once V is in the table, the grid begins its next row.</summary>
+        ''' <summary>Validates the value typed in the row begun V; once V is in the table, the grid begins its next row,
+        ''' unless the user went on to another cell of V.</summary>
         Private Sub EndNewRowEdit(V As DataRowView, Column As Integer, OldValue As Object)
             If IsDisposed Then Return
-            Dim Back = Dg.CurrentCellAddress
+            Dim Back = Dg.CurrentCellAddress, Row = Dg.RowCount - 1
             Try
-                Dg.CurrentCell = Dg(Column, Dg.RowCount - 1)
+                Dg.CurrentCell = Dg(Column, Row)
                 ValidateValue(Column, OldValue)
             Catch ex As Exception
                 GlobalFunctions.PolyStatusAlert(ex.Message)
@@ -135,6 +136,8 @@ Namespace PolymorpheRévolution
             ' Adding V to the table gave the grid one row more: its rows are made again from the table.
             CType(Dg.BindingContext(Dg.DataSource), CurrencyManager).Refresh()
             ReopenNewRow(If(Back.X >= 0, Back.X, Column))
+            ' Tab (or a click) to another cell of the row: the user goes on with that row.
+            If Back.Y = Row AndAlso Back.X >= 0 AndAlso Back.X <> Column Then Dg.CurrentCell = Dg(Back.X, Row)
         End Sub
 
         ''' <summary>Ends the edit of the grid, and validates at once a row begun.</summary>
@@ -291,6 +294,21 @@ Namespace PolymorpheRévolution
                 Return Done
             End If
             Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        End Function
+
+        ''' <summary>Escape drops what was typed, and the row begun with it; the grid keeps the keyboard.</summary>
+        Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+            Dim V = Owner.NewRowBegun()
+            If e.KeyCode <> Keys.Escape OrElse (V Is Nothing AndAlso Not IsCurrentCellInEditMode) Then Return MyBase.ProcessDataGridViewKey(e)
+            If V Is Nothing Then
+                CancelEdit()
+            Else
+                Owner._Pending.Clear()
+                Owner.DropNewRow(V)
+                AllowUserToAddRows = True
+            End If
+            Focus()
+            Return True
         End Function
     End Class
 

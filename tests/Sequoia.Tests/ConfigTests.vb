@@ -12,14 +12,18 @@ Public Class ConfigTests
     Private C As Sequoia.Config
     Private Line As DataRow
 
-    Private Sub Open()
+    Private Sub Open(Optional ArticleAfterInsert As Boolean = False)
         Dim Dt = P.GetData("LG_GLOBALE", "1 = 0", Nothing, 0, True, True)
         Line = Dt.NewRow
         Line("LG_GLOBALE") = Lg
         Line("ET_GLOBAL") = New Guid("c4000000-0000-4000-8000-000000000001")
-        Line("ARTICLE") = "VELO_MESURE"
+        If Not ArticleAfterInsert Then Line("ARTICLE") = "VELO_MESURE"
         Dt.Rows.Add(Line)
         P.SaveDatarow(Line)
+        If ArticleAfterInsert Then
+            Line("ARTICLE") = "VELO_MESURE"
+            P.SaveDatarow(Line)
+        End If
         Reopen()
     End Sub
 
@@ -62,6 +66,16 @@ Public Class ConfigTests
             Same("54|54||" & Lg.ToString & "|VELO_MESURE|USAGE|TAILLE|{INCONNU}",
                  Accodance("{CF_TAILLE}|{cf_taille}|{CF_SELLE}|{LG_GLOBALE}|{Article}|{variable}|{Variable Ligne}|{INCONNU}", Row("USAGE").Tag, Row("TAILLE").Tag))
             Same("sans accolade", Accodance("sans accolade", Row("USAGE").Tag, Row("USAGE").Tag))
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Sub ALineWhoseArticleIsSetAfterItsInsertGetsItsQuestions()
+        Open(ArticleAfterInsert:=True)
+        Try
+            Check(Row("TAILLE").Visible AndAlso Row("NB_VITESSES").Visible)
+            Same("False", Saved("LG_GLOBALE_CONFIGURE", "LG_GLOBALE", Lg)("PORTE_BAGAGES"))
         Finally
             Close()
         End Try

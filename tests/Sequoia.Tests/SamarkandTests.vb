@@ -66,6 +66,16 @@ Public Class SamarkandTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Types Text into the current cell and presses Key, as a user does.</summary>
+    Private Shared Sub Type(P As Polymorphe, Text As String, Key As Keys)
+        Dim Dg = P.PgDg
+        Dg.BeginEdit(True)
+        Dg.EditingControl.Text = Text
+        Dg.NotifyCurrentCellDirty(True)
+        GetType(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dg, {Key})
+        Application.DoEvents()
+    End Sub
+
     Private Shared Function Child(P As Polymorphe, Title As String) As Polymorphe
         Return P.Children.First(Function(C) C.Text = Title)
     End Function
@@ -147,6 +157,21 @@ Public Class SamarkandTests
         End Try
     End Sub
 
+    Public Sub EscapeDropsTheNewRowAndTheGridGoesOn()
+        Open()
+        Try
+            Dim W = S.P.LoadPolymorphe("ATELIER", "ATELIER LIKE 'S16\_%'")
+            W.PgDg.CurrentCell = W.PgDg.Rows(W.PgDg.NewRowIndex).Cells("ATELIER")
+            Type(W, "S16_ESSAI", Keys.Escape)
+            Same("", Shown(W, "ATELIER"))
+            Edit(W, -1, "ATELIER", "S16_MONTAGE")
+            Same("S16_MONTAGE", Shown(W, "ATELIER"))
+            Same("S16_MONTAGE", Scalar("SELECT string_agg(ATELIER, ',') FROM ATELIER WHERE ATELIER LIKE 'S16%'"))
+        Finally
+            Close()
+        End Try
+    End Sub
+
     Public Sub UtilisateurSequoiaIsForTheAdministratorAndMakesOrDropsTheUser()
         Db.ExecuteQuery("INSERT INTO TIERS (TYPE, TIERS, DESIGNATION, UTILISATEUR_SEQUOIA) VALUES ('Personnel', 'S4_PAUL', 's4_paul', 0), ('Personnel', 'S4_ANNE', 's4_anne', 0)")
         DropTestUsers()
@@ -216,6 +241,22 @@ Public Class SamarkandTests
             Dim Lines = Child(S.P.LoadPolymorphe("BESOIN_EN_TETE", "REF_INTERNE = 'S4_LG'"), "Lignes")
             Edit(Lines, -1, "ARTICLE", "ROUE")
             Same("ROUE", Scalar("SELECT ARTICLE FROM LG_GLOBALE WHERE ET_GLOBAL = '5a3c4000-0000-4000-8000-000000000003'"))
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Sub ValuesTypedAcrossANewOrderLineMakeOneLine()
+        Db.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE) VALUES ('5a3c4000-0000-4000-8000-000000000004', 'Devis', 'S16_LG')")
+        Open()
+        Try
+            Dim Lines = Child(S.P.LoadPolymorphe("BESOIN_EN_TETE", "REF_INTERNE = 'S16_LG'"), "Lignes")
+            Lines.PgDg.CurrentCell = Lines.PgDg.Rows(Lines.PgDg.NewRowIndex).Cells("LIGNE")
+            Type(Lines, "2", Keys.Tab)
+            Type(Lines, "PORTAIL", Keys.Tab)
+            Type(Lines, "MAG", Keys.Tab)
+            Type(Lines, "4", Keys.Enter)
+            Same("2 PORTAIL MAG 4", Scalar("SELECT string_agg(concat_ws(' ', LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK), ',') FROM LG_GLOBALE WHERE ET_GLOBAL = '5a3c4000-0000-4000-8000-000000000004'"))
         Finally
             Close()
         End Try
