@@ -51,7 +51,15 @@ Namespace PolymorpheRévolution
                 T.Visible = True
                 Host.Controls.Add(T)
                 T.BringToFront()
+                RemoveHandler T.VisibleChanged, AddressOf LayOutShownStrip
+                AddHandler T.VisibleChanged, AddressOf LayOutShownStrip
             Next
+        End Sub
+
+        ''' <summary>Lays a strip out again once shown: laid out in a hidden window, it put too many items in the overflow, and
+        ''' Mono's layout on showing leaves the items it brings back at their bounds of the overflow drop-down.</summary>
+        Private Shared Sub LayOutShownStrip(sender As Object, e As EventArgs)
+            CType(sender, ToolStrip).PerformLayout()
         End Sub
     End Class
 End Namespace

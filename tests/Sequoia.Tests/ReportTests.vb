@@ -183,6 +183,18 @@ Public Class ReportTests
         Panels()(0).Close()
     End Sub
 
+    ''' <summary>The toolbar of a report window shown for the first time has each of its items where it is clicked, none over another.</summary>
+    Public Sub TheToolbarIsLaidOutWhenTheWindowFirstShows()
+        Dim G = Report("FileName", "essai.rpt"), Ts = G.GetTS(0)
+        G.FindForm().Show()
+        Dim Shown = Ts.Items.Cast(Of ToolStripItem).Where(Function(I) I.Placement = ToolStripItemPlacement.Main).ToList
+        For Each I In Shown
+            Same(I, Ts.GetItemAt(I.Bounds.X + I.Bounds.Width \ 2, I.Bounds.Y + I.Bounds.Height \ 2), "clicked in its middle")
+            Check(Not Shown.Any(Function(J) J IsNot I AndAlso J.Bounds.IntersectsWith(I.Bounds)), I.Name & " is over another item")
+        Next
+        G.FindForm().Close()
+    End Sub
+
     ''' <summary>Takes one SMTP session and returns what came after DATA.</summary>
     Private Shared Function Sink(L As TcpListener) As String
         Using C = L.AcceptTcpClient(), S = C.GetStream(), R As New StreamReader(S), W As New StreamWriter(S) With {.AutoFlush = True, .NewLine = vbCrLf}
