@@ -90,12 +90,15 @@ $$;
 
 -- An order line of an article that asks questions gets them, for Config to show, answered with their
 -- plain default (a "Choix" one as Config reads it: True for true, vrai or oui, else False); a default
--- formula ({CF_...}) is left to Config. A line whose article changes gets those of its new article.
+-- formula ({CF_...}) is left to Config. A line whose article is set or changed gets those of that
+-- article, keeping the answers (and sub-answers) to the questions it asks too, as Config's configured
+-- copy of the article does.
 CREATE FUNCTION LG_GLOBALE_QUESTIONS() RETURNS trigger LANGUAGE plpgsql AS $$
 BEGIN
     IF TG_OP = 'UPDATE' THEN
         IF OLD.ARTICLE IS NOT DISTINCT FROM NEW.ARTICLE THEN RETURN NULL; END IF;
-        DELETE FROM LG_GLOBALE_CONFIGURE WHERE LG_GLOBALE = NEW.LG_GLOBALE;
+        DELETE FROM LG_GLOBALE_CONFIGURE L WHERE L.LG_GLOBALE = NEW.LG_GLOBALE
+            AND NOT EXISTS (SELECT FROM ARTICLE_CONFIGURABLE C WHERE C.ARTICLE = NEW.ARTICLE AND C.VARIABLE = split_part(L.VARIABLE, '\', 1));
     END IF;
     INSERT INTO LG_GLOBALE_CONFIGURE (LG_GLOBALE, VARIABLE, ID_CONFIGURABLE, GROUPE, ORDRE, COMMENTAIRE, VALEUR)
     SELECT NEW.LG_GLOBALE, C.VARIABLE, C.ID, C.GROUPE, C.ORDRE, C.COMMENTAIRE,
