@@ -296,6 +296,13 @@ Namespace PolymorpheRévolution
             Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
         End Function
 
+        ''' <summary>A click gives the grid the keyboard, also when no control of its window has it (Mono's click
+        ''' would not, once the control that had it is closed with its screen or window).</summary>
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            If Not ContainsFocus Then Focus()
+            MyBase.OnMouseDown(e)
+        End Sub
+
         ''' <summary>Escape drops what was typed, and the row begun with it; the grid keeps the keyboard.</summary>
         Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
             Dim V = Owner.NewRowBegun()

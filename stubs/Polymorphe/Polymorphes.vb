@@ -239,7 +239,6 @@ Namespace PolymorpheRévolution
 
         ''' <summary>Closes the open screen and its child screens.</summary>
         Public Sub Btn_Close_Click(sender As Object, e As EventArgs) Handles Btn_Close.Click
-            Dim Keyboard = ContainsFocus
             For Each P As Polymorphe In Spc_Double.Panel1.Controls.OfType(Of Polymorphe).ToList
                 P.PgGrid.EndEdit()
                 For Each Tp In Tc_Sp.TabPages.Cast(Of TabPage).Where(Function(x) x.Controls.Count > 0 AndAlso TypeOf x.Controls(0) Is Polymorphe).ToList
@@ -251,8 +250,6 @@ Namespace PolymorpheRévolution
             Next
             Spc_Double.Panel2Collapsed = Tc_Sp.TabPages.Count = 0
             _CurrentPolymorphe = Nothing
-            ' The keyboard went with the screen: the window takes it back for the next one.
-            If Keyboard Then Focus()
         End Sub
 
         ''' <summary>Escape closes the open drop-down of the menu at that level.</summary>
