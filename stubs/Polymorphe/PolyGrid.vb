@@ -59,8 +59,7 @@ Namespace PolymorpheRévolution
 
         ''' <summary>Ends the edit of the row under the cursor, so that a new row joins its table.</summary>
         Public Sub ValidateDrUnder()
-            Dim V = If(Dg.CurrentRow Is Nothing, Nothing, TryCast(Dg.CurrentRow.DataBoundItem, DataRowView))
-            If V IsNot Nothing AndAlso V.IsNew Then V.EndEdit()
+            NewRowBegun()?.EndEdit()
         End Sub
 
         Friend Function SelectedDatarows() As List(Of DataRow)
@@ -276,8 +275,8 @@ Namespace PolymorpheRévolution
         Friend Owner As PolyGrid
 
         Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
-            Dim V = If(CurrentRow Is Nothing, Nothing, TryCast(CurrentRow.DataBoundItem, DataRowView))
-            If V IsNot Nothing AndAlso V.IsNew AndAlso rowIndex <> CurrentRow.Index Then
+            Dim V = Owner.NewRowBegun()
+            If V IsNot Nothing AndAlso rowIndex <> CurrentRow.Index Then
                 If IsCurrentCellInEditMode OrElse Owner._Pending.Count > 0 Then
                     Owner.EndEdit()
                     If IsCurrentCellInEditMode Then Return False
@@ -287,7 +286,7 @@ Namespace PolymorpheRévolution
                     Owner.DropNewRow(V)
                     AllowUserToAddRows = True
                 End If
-            ElseIf V IsNot Nothing AndAlso V.IsNew AndAlso AllowUserToAddRows AndAlso Not IsCurrentCellInEditMode Then
+            ElseIf V IsNot Nothing AndAlso AllowUserToAddRows AndAlso Not IsCurrentCellInEditMode Then
                 AllowUserToAddRows = False
                 Dim Done = MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
                 AllowUserToAddRows = True

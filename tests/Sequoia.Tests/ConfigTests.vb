@@ -17,13 +17,10 @@ Public Class ConfigTests
         Line = Dt.NewRow
         Line("LG_GLOBALE") = Lg
         Line("ET_GLOBAL") = New Guid("c4000000-0000-4000-8000-000000000001")
-        If Not ArticleAfterInsert Then Line("ARTICLE") = "VELO_MESURE"
         Dt.Rows.Add(Line)
+        If ArticleAfterInsert Then P.SaveDatarow(Line)
+        Line("ARTICLE") = "VELO_MESURE"
         P.SaveDatarow(Line)
-        If ArticleAfterInsert Then
-            Line("ARTICLE") = "VELO_MESURE"
-            P.SaveDatarow(Line)
-        End If
         Reopen()
     End Sub
 

@@ -59,20 +59,20 @@ Public Class SamarkandTests
         Dim Dg = P.PgDg
         P.Pols.CurrentPolymorphe = P
         Dg.CurrentCell = Dg.Rows(If(Row < 0, Dg.NewRowIndex, Row)).Cells(Field)
-        Dg.BeginEdit(True)
-        Dg.EditingControl.Text = Text
-        Dg.NotifyCurrentCellDirty(True)
-        Dg.EndEdit()
-        Application.DoEvents()
+        Type(P, Text, Keys.None)
     End Sub
 
-    ''' <summary>Types Text into the current cell and presses Key, as a user does.</summary>
+    ''' <summary>Types Text into the current cell and presses Key, as a user does (Keys.None: the edit is ended).</summary>
     Private Shared Sub Type(P As Polymorphe, Text As String, Key As Keys)
         Dim Dg = P.PgDg
         Dg.BeginEdit(True)
         Dg.EditingControl.Text = Text
         Dg.NotifyCurrentCellDirty(True)
-        GetType(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dg, {Key})
+        If Key = Keys.None Then
+            Dg.EndEdit()
+        Else
+            GetType(DataGridView).GetMethod("ProcessDialogKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Dg, {Key})
+        End If
         Application.DoEvents()
     End Sub
 
