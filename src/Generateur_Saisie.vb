@@ -7,7 +7,7 @@ Public Class Generateur_Saisie
     Private _Pold As PolyData.PolyData
     Private _Pol As Polymorphe
 
-    Private _dt_personnel As New DataTable
+    Private _dt_personnel As DataTable
     
     Sub LoadData(ByVal Pold As PolyData.PolyData, ByVal Pol As Polymorphe)
         _Pold = Pold
@@ -52,12 +52,12 @@ Public Class Generateur_Saisie
             Else
                 _dt_personnel = _Pold.GetDataQuery("SELECT T.TIERS, T.ATELIER FROM TIERS T LEFT OUTER JOIN ATELIER A ON T.ATELIER = A.ATELIER WHERE T.TYPE = 'Personnel' AND ISNULL(T.INACTIF,0) = 0 AND T." + COL + " IN(" + Liste_Personnel + ") ORDER BY A.ATELIER,T.DESIGNATION,T.PRENOM", Nothing, True, False, True)
             End If
-            ' _dt_personnel only becomes Nothing here, after a failed query, and the form then
-            ' closes.
-            If _dt_personnel Is Nothing Then
-                PolyMessage("Aucune Sélection de Personnel ou d'atelier sur le Polymorphe sous jacent" + vbCrLf + "le générateur va être fermé", "Polymorphe 2.0", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                Me.Close()
-            End If
+        End If
+        ' _dt_personnel is Nothing when no staff or workshop row is selected, or when the query
+        ' finds no staff, and the form then closes.
+        If _dt_personnel Is Nothing Then
+            PolyMessage("Aucune Sélection de Personnel ou d'atelier sur le Polymorphe sous jacent" + vbCrLf + "le générateur va être fermé", "Polymorphe 2.0", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+            Me.Close()
         End If
         EnableAffecter()
     End Sub
@@ -108,6 +108,7 @@ Public Class Generateur_Saisie
             CComm.Tag = PP.Result
             CComm.Text = PP.Result
         End If
+        PP.Dispose()
         EnableAffecter()
     End Sub
 
@@ -121,6 +122,7 @@ Public Class Generateur_Saisie
             CDep.Tag = PP.Result
             CDep.Text = Isnull(_Pold.GetDataScalar("SELECT ISNULL(DESIGNATION,ARTICLE) FROM ARTICLE WHERE ARTICLE='" + PP.Result.ToString.Replace("'", "''") + "'", True, False), "")
         End If
+        PP.Dispose()
         EnableAffecter()
     End Sub
 

@@ -20,14 +20,14 @@ Public Class Gestion_Stock
             ' string that lacks them leaves the localisation and net-requirements controls
             ' unchanged.
             If S.Length >= 8 Then
-                TxtTypeArticle.Text = S(0)
-                TxtFamille.Text = S(1)
-                TxtSousFamille.Text = S(2)
-                TxtArticle.Text = S(3)
-                TxtCommande.Text = S(4)
-                TxtFournisseur.Text = S(5)
+                TxtTypeArticle.Text = S(0).Replace("''", "'")
+                TxtFamille.Text = S(1).Replace("''", "'")
+                TxtSousFamille.Text = S(2).Replace("''", "'")
+                TxtArticle.Text = S(3).Replace("''", "'")
+                TxtCommande.Text = S(4).Replace("''", "'")
+                TxtFournisseur.Text = S(5).Replace("''", "'")
                 Try
-                    Dtp.Value = CDate(S(6))
+                    Dtp.Value = Date.ParseExact(S(6), "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
                 Catch
                     ' Covers an unparseable date and a date below MinDate.
                     Dtp.Value = Today.AddYears(10)
@@ -39,7 +39,7 @@ Public Class Gestion_Stock
                 End Try
 
                 Try
-                    TxtLocalisation.Text = S(8)
+                    TxtLocalisation.Text = S(8).Replace("''", "'")
                 Catch
 
                 End Try
@@ -140,11 +140,13 @@ Public Class Gestion_Stock
                     TxtLocalisation.Text = CStr(Cb.Result)
             End Select
         End If
+        Cb.Dispose()
     End Sub
     Private Sub BtnOk_Click(sender As System.Object, e As System.EventArgs) Handles BtnOk.Click
 
         ' The field order must match the indices read in Init, from 0 for type through 9 for net
-        ' requirements. The date is written as dd/MM/yyyy and read back with CDate.
+        ' requirements. The date is written as dd/MM/yyyy and read back in that form. Quotes are
+        ' doubled here and made single again when read back.
         Dim S As String = TxtTypeArticle.Text.Replace("'", "''") & "," &
                           TxtFamille.Text.Replace("'", "''") & "," &
                           TxtSousFamille.Text.Replace("'", "''") & "," &

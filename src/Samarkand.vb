@@ -81,7 +81,7 @@ Public Class Samarkand
                      Try
                          If ApplicationDeployment.CurrentDeployment.CheckForUpdate Then
                              PolyStatusInfos("Une mise a jour de Séquoia est en cours d'installation....", Color.Blue)
-                             UpdateSequoia()
+                             Invoke(New MethodInvoker(AddressOf UpdateSequoia))
                          End If
                      Catch ex As Exception
                      End Try
@@ -303,7 +303,7 @@ Public Class Samarkand
                     If PolyMessage("Etes-vous certain de vouloir décocher Utilisateur Séquoia", "Séquoia PX", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
 
                         Dim Schema_Coworker As String = GlobalFunctions.Pold.GetDataScalar("SELECT name FROM  sys.schemas WHERE principal_id = USER_ID('" & P.CurrentDr.Item("DESIGNATION").Replace("'", "''") & "')")
-                        If Schema_Coworker <> "" Then GlobalFunctions.Pold.ExecuteQuery("ALTER AUTHORIZATION ON SCHEMA::[" & Schema_Coworker.Replace("]", "]]") & "] TO [" & P.CurrentDr.Item("DESIGNATION").ToString.Replace("]", "]]") & "]")
+                        If Schema_Coworker <> "" Then GlobalFunctions.Pold.ExecuteQuery("ALTER AUTHORIZATION ON SCHEMA::[" & Schema_Coworker.Replace("]", "]]") & "] TO [dbo]")
                         GlobalFunctions.Pold.ExecuteQuery("DROP USER [" & P.CurrentDr.Item("DESIGNATION").ToString.Replace("]", "]]") & "]", True)
                         Dim dl = GlobalFunctions.Pold.GetDataQuery("SELECT DESIGNATION FROM TIERS WHERE TYPE = 'Personnel' AND UTILISATEUR_SEQUOIA = 1 AND DESIGNATION <> '" & P.CurrentDr.Item("DESIGNATION").Replace("'", "''") & "'")
                         For Each dr As DataRow In dl.Rows
@@ -564,7 +564,7 @@ Public Class Samarkand
             "SYS_LISTE#SELECT * FROM SYS_LISTE WHERE SYS_LISTE LIKE 'PolyQueryEditor%'" & vbCrLf &
             "GO" & vbCrLf &
             "SYS_COULEUR#SELECT * FROM SYS_COULEUR  WHERE UTILISATEUR LIKE '__MODELE__%'" & vbCrLf &
-            "GO"
+            "GO" & vbCrLf
         Do While txt.IndexOf(vbNewLine & "GO" & vbNewLine) > 0
             Dim query = txt.Substring(0, txt.IndexOf(vbNewLine & "GO" & vbNewLine)).Trim
             txt = txt.Substring(txt.IndexOf(vbNewLine & "GO" & vbNewLine) + 4)
@@ -589,7 +589,6 @@ Public Class Samarkand
 
         Try
             My.Computer.Network.DownloadFile(GlobalFunctions.FtpSequoia & "/UpdateDataForSequoia_" & Application.ProductVersion.Replace(".", "_") & ".xml", Filename, GlobalFunctions.FtpUser, "FTP_PASSWORD")
-            GlobalFunctions.Pold.SetParameter("DownloadXmlDataForSequoia", Application.ProductVersion)
         Catch
             Return
         End Try
@@ -614,6 +613,7 @@ Public Class Samarkand
                 End If
             Next
         Next
+        GlobalFunctions.Pold.SetParameter("DownloadXmlDataForSequoia", Application.ProductVersion)
 
     End Sub
 
@@ -652,7 +652,9 @@ Public Class Samarkand
                     GlobalFunctions.Pols.LoadPolymorphe(tb(0), tb(1), Nothing, If(tb.Length > 2, tb(2), Nothing))
                 End If
                 File.Delete(_Filename_Infocob)
-            Catch
+            Catch ex As Exception
+                GlobalFunctions.PolyStatusAlert(ex.Message)
+                File.Delete(_Filename_Infocob)
             End Try
         End If
         Tps_Infocob.Start()

@@ -343,6 +343,9 @@ Namespace PolyData
                                                           End Function)
             ' DROP USER x: its table rights go first, as SQL Server drops them with the user
             S = Regex.Replace(S, "^\s*DROP\s+USER\s+(""(?:[^""]|"""")*""|\S+)", "REVOKE ALL ON ALL TABLES IN SCHEMA public FROM $1; DROP ROLE $1", O)
+            ' ALTER AUTHORIZATION ON SCHEMA::s TO p → ALTER SCHEMA s OWNER TO p, dbo standing for the database's owner
+            S = Regex.Replace(S, "^\s*ALTER\s+AUTHORIZATION\s+ON\s+SCHEMA::(\S+)\s+TO\s+(\S+?)[\s;]*$", Function(M) If(M.Groups(2).Value.ToLower <> "dbo", "ALTER SCHEMA " & M.Groups(1).Value & " OWNER TO " & M.Groups(2).Value,
+                "DO $o$ BEGIN EXECUTE 'ALTER SCHEMA " & M.Groups(1).Value.Replace("'", "''") & " OWNER TO ' || quote_ident((SELECT pg_get_userbyid(datdba) FROM pg_database WHERE datname = current_database())); END $o$"), O)
             ' ALTER VIEW → CREATE OR REPLACE VIEW
             S = Regex.Replace(S, "^\s*ALTER\s+VIEW\b", "CREATE OR REPLACE VIEW", O)
             ' dbo.name, sysobjects

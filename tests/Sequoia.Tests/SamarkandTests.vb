@@ -183,6 +183,7 @@ Public Class SamarkandTests
             Same(Nothing, Answer(DialogResult.OK, Sub() Edit(T, Anne, "UTILISATEUR_SEQUOIA", "1")))
             Same(Nothing, Answer(DialogResult.OK, Sub() Edit(T, Paul, "UTILISATEUR_SEQUOIA", "1")))
             Same("s4_anne,s4_paul", Users())
+            Db.ExecuteQuery("GRANT s4_paul TO sequoia; CREATE SCHEMA s4_paul AUTHORIZATION s4_paul")
             Same("1,1", Column(T, "UTILISATEUR_SEQUOIA"))
             Same("Séquoia PX", Answer(DialogResult.No, Sub() Edit(T, Paul, "UTILISATEUR_SEQUOIA", "0")))
             Same("1", Scalar("SELECT UTILISATEUR_SEQUOIA FROM TIERS WHERE TIERS = 'S4_PAUL'"), "kept when the user says no")
@@ -395,6 +396,8 @@ End Class"
             File.WriteAllText(Exchange, "NOPE" & vbCrLf & vbCrLf)
             Check(WaitFor(Function() Not File.Exists(Exchange)))
             Same("Attention le polymorphe demandé par Infocob NOPE, n'existe pas", S.SST_Alert.Text)
+            File.WriteAllText(Exchange, "TIERS")
+            Check(WaitFor(Function() Not File.Exists(Exchange)), "a file that fails is consumed too")
         Finally
             Db.SetParameter("Infocob:Liaison Infocob Sequoia Active", "False")
             Close()
@@ -500,6 +503,16 @@ End Class"
                 INSERT INTO SYS_COULEUR (UTILISATEUR, ELEMENT, COULEUR) VALUES ('__MODELE__Ancien', 'Fond', 0);
                 DELETE FROM SYS_PARAMETRE WHERE SYS_PARAMETRE = 'DownloadXmlDataForSequoia'")
             GlobalFunctions.SetConfigElement("FtpSequoia", "")
+            Db.ExecuteQuery("ALTER TABLE SYS_COULEUR ADD CONSTRAINT S4_REFUSE CHECK (ELEMENT <> 'Fond') NOT VALID")
+            Open()
+            Try
+                Check(WaitFor(Function() Scalar("SELECT COUNT(*) FROM SYS_COULEUR WHERE UTILISATEUR = '__MODELE__Ancien'") = "0"), "begun")
+                Threading.Thread.Sleep(1000)
+                Same(Nothing, Db.GetParameter("DownloadXmlDataForSequoia"), "a failed import is not marked done")
+            Finally
+                Close()
+                Db.ExecuteQuery("ALTER TABLE SYS_COULEUR DROP CONSTRAINT S4_REFUSE")
+            End Try
             Open()
             Try
                 Check(WaitFor(Function() Db.GetParameter("DownloadXmlDataForSequoia") = Application.ProductVersion), "downloaded")

@@ -225,12 +225,14 @@ Public Class ScreensTests
         Pols.CurrentPolyGrid.Dg.SelectAll()
         Dim Said As New List(Of String)
         Same(1, Drive(AddressOf Sq.Sq_Generateur_Saisie, Msg(Said), [On](Of Sequoia.Generateur_Saisie)(Sub(F) F.Close())))
+        Pols.CurrentPolyGrid.Dg.ClearSelection()
+        Same(1, Drive(AddressOf Sq.Sq_Generateur_Saisie, Msg(Said), [On](Of Sequoia.Generateur_Saisie)(Sub(F) F.Close())), "nothing selected")
         Pols.FindForm.Close()
-        Check(Said(0).StartsWith("Aucune Sélection de Personnel"), Said(0))
+        Check(Said.Count = 2 AndAlso Said.All(Function(T) T.StartsWith("Aucune Sélection de Personnel")), String.Join("|", Said))
     End Sub
 
     Public Sub GestionStockRestoresPicksAndSavesTheCriteria()
-        P.SaveConfig("Gestion_Stock:Parametres Selection", "Produit fini,CYCLE,,VELO,,,01/01/2000,True,MAG")
+        P.SaveConfig("Gestion_Stock:Parametres Selection", "Produit fini,CYCLE,,VELO L''ANE,,,01/01/2000,True,MAG")
         P.SetParameter("Gestion_Stock_FOURNISSEUR", "SELECT 'SCR_F' AS TIERS")
         Dim Restored As String = Nothing
         Drive(AddressOf Sq.Sq_Gestion_Stock, [On](Of Sequoia.Gestion_Stock)(
@@ -241,8 +243,8 @@ Public Class ScreensTests
                 F.BtnOk.PerformClick()
             End Sub), Pick("SCR_F"), Pick("VILLE"))
         P.ExecuteQuery("DELETE SYS_PARAMETRE WHERE SYS_PARAMETRE = 'Gestion_Stock_FOURNISSEUR'")
-        Same("Produit fini,CYCLE,VELO,True,MAG,False", Restored)
-        Same("Produit fini,CYCLE,VILLE,VELO,,SCR_F," & Today.AddYears(10).ToString("dd/MM/yyyy") & ",True,MAG,False", P.GetConfig("Gestion_Stock:Parametres Selection"))
+        Same("Produit fini,CYCLE,VELO L'ANE,True,MAG,False", Restored)
+        Same("Produit fini,CYCLE,VILLE,VELO L''ANE,,SCR_F," & Today.AddYears(10).ToString("dd/MM/yyyy") & ",True,MAG,False", P.GetConfig("Gestion_Stock:Parametres Selection"))
     End Sub
 
     Public Sub ParamSequoiaFunctionSavesTheValuesThatTheActionRunsWith()
