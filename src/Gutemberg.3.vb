@@ -287,6 +287,7 @@ Partial Public Class Gutemberg
 
                         If Not RedirReport(CrReport, , False, _Pold.ConnnectionString, False) Then
                             PolyMessage("Impossible de visualiser l'état " + Brindille + ", Pb de redirection")
+                            CrReport.Dispose()
                             Affiche_Message("Terminé", 0)
                             _StopEvt = False
                             Return False
@@ -294,6 +295,7 @@ Partial Public Class Gutemberg
                     Catch ex As Exception
                         PolyMessage("Impossible de visualiser l'état " + Brindille + ", Pb Installation Crystal" + vbCrLf + ex.Message)
                         Affiche_Message("Terminé", 0)
+                        CrReport.Dispose()
                         CrReport = Nothing
                         Cursor.Current = Cursors.Default
                         _StopEvt = False
@@ -353,10 +355,10 @@ Partial Public Class Gutemberg
                             Dim TmpValue
                             Dim CurrentParam
                             Dim Answered As Boolean = False
-                            ' A COMException is retried, up to 15 attempts in all. The counter is
-                            ' not reset per entry, so the 15 attempts are shared by every
-                            ' parameter of this call. Any other exception drops a cached report
-                            ' from _Rps and aborts, so the next call reloads it from disk.
+                            ' A COMException is retried, up to 15 attempts for each parameter.
+                            ' Any other exception drops a cached report from _Rps and aborts, so
+                            ' the next call reloads it from disk.
+                            nbpassageloop = 0
                             Do
                                 nbpassageloop = nbpassageloop + 1
                                 Try
@@ -387,7 +389,8 @@ Partial Public Class Gutemberg
                             CurrentParam = ptrdefault(0)
 
                             ' The prompt depends on the parameter type. Cancelling the date dialog
-                            ' or the input box aborts the whole load.
+                            ' or the input box aborts the whole load; the input box gives an empty
+                            ' text when cancelled, so an empty answer aborts too.
                             If TmpValue.ToString.ToUpper = "{QUESTION}" Then
                                 Answered = True
                                 Select Case pField.ValueType
@@ -400,6 +403,7 @@ Partial Public Class Gutemberg
                                         If Calndr.ShowDialog() = DialogResult.OK Then
                                             TmpValue = Calndr.SelectedDate
                                         Else
+                                            Calndr.Dispose()
                                             _StopEvt = False
                                             Return False
                                         End If
@@ -412,7 +416,7 @@ Partial Public Class Gutemberg
                                         End If
                                     Case Else
                                         TmpValue = InputBox(pField.PromptText, _ReportName)
-                                        If TmpValue Is Nothing Then
+                                        If TmpValue = "" Then
                                             _StopEvt = False
                                             Return False
                                         End If
@@ -575,7 +579,8 @@ Partial Public Class Gutemberg
                 If MailPJ = "" Then MailPJ = _ExportPDFName
                 MailPJ = GetVariable(MailPJ)
                 t._ExportPDFName = MailPJ
-                SendMail(MailDestinataire, MailObjet, MailMessage, GetPDFFile(CrReport, t), Nothing, Not ViewBeforeSend, CC, CCI)
+                Dim PDFFile() As String = GetPDFFile(CrReport, t)
+                If Not PDFFile Is Nothing Then SendMail(MailDestinataire, MailObjet, MailMessage, PDFFile, Nothing, Not ViewBeforeSend, CC, CCI)
                 Return False
             ElseIf DirectPrint Then
                 Try
@@ -633,7 +638,8 @@ Partial Public Class Gutemberg
 
         Catch ex As Exception
             ' Any other error is shown in the status bar, and the function returns False unless
-            ' LoadData was already set.
+            ' LoadData was already set. _StopEvt is reset so that later loads are not refused.
+            _StopEvt = False
             _Pols.StatusInformation.Text = "L'erreur suivante est survenue : " + ex.Message + vbCrLf + "Relancez votre impression"
         End Try
     End Function

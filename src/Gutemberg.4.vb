@@ -45,7 +45,7 @@ Partial Public Class Gutemberg
         ' The first flagged entry's second field is the query whose rows drive the mailing.
         For Each Item As String In FinParam
             Dim Ls_Info() As String = Item.Split("Ð")
-            If Isnull(Ls_Info(2), "").ToLower = "true" Then
+            If Ls_Info.Length > 2 AndAlso Isnull(Ls_Info(2), "").ToLower = "true" Then
                 Param = Ls_Info(1)
                 Exit For
             End If
@@ -65,10 +65,10 @@ Partial Public Class Gutemberg
             ' recipient, 3 the subject, 4 the PDF name and 5 the message. Column 2 is not read.
             If DtRw.Table.Columns.Count > 1 Then
                 Try
-                    Sl.Remove("MailDestinataire")
-                    Sl.Remove("MailObjet")
-                    Sl.Remove("PDFName")
-                    Sl.Remove("MailMessage")
+                    If Sl.Contains("MailDestinataire") Then Sl.Remove("MailDestinataire")
+                    If Sl.Contains("MailObjet") Then Sl.Remove("MailObjet")
+                    If Sl.Contains("PDFName") Then Sl.Remove("PDFName")
+                    If Sl.Contains("MailMessage") Then Sl.Remove("MailMessage")
                 Catch
 
                 End Try
@@ -109,7 +109,7 @@ Partial Public Class Gutemberg
                 Dim Ls_Info() As String = Item.Split("Ð")
                 If Ls_Info.Length = 3 Then
                     If Isnull(Ls_Info(2), "").ToLower = "true" Then
-                        Param_Sup += Ls_Info(0) + "Ð" + DtRw(0) + "ÐFalse¥"
+                        Param_Sup += Ls_Info(0) + "Ð" + DtRw(0).ToString + "ÐFalse¥"
                     Else
                         Param_Sup += Item + "¥"
                     End If
@@ -305,9 +305,12 @@ Partial Public Class Gutemberg
                             If Not _Rps.ContainsKey(ReportName) Then
                                 _Rps.Add(ReportName, Rp)
                             End If
+                        Else
+                            Rp.Dispose()
                         End If
                     Catch Ex As Exception
                         ' Any load error ends the whole preload, not just this report.
+                        If Not Rp Is Nothing Then Rp.Dispose()
                         Exit Sub
                     End Try
                 Else
@@ -448,7 +451,7 @@ Partial Public Class Gutemberg
         Dim Tg As Cr_Tag
         Cr = GetActiveCr()
 
-        If Cr.ReportSource Is Nothing Then
+        If Cr Is Nothing OrElse Cr.ReportSource Is Nothing Then
             Exit Sub
         End If
 
@@ -461,7 +464,9 @@ Partial Public Class Gutemberg
 
         Tg = CType(Cr.Tag, Cr_Tag)
 
-        SendMail(Tg._MailTo, Tg._SubjectMail, Tg._BodyMail, GetPDFFile(CType(Cr.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument), Tg), _MailFrom, False, Tg._CC, Tg._CCi, "Default")
+        Dim PDFFile() As String = GetPDFFile(CType(Cr.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument), Tg)
+        If PDFFile Is Nothing Then Exit Sub
+        SendMail(Tg._MailTo, Tg._SubjectMail, Tg._BodyMail, PDFFile, _MailFrom, False, Tg._CC, Tg._CCi, "Default")
         Trace(CType(Cr.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument), Tg)
     End Sub
 
@@ -469,11 +474,13 @@ Partial Public Class Gutemberg
         Dim Cr As CrystalDecisions.Windows.Forms.CrystalReportViewer
         Cr = GetActiveCr()
 
-        If Cr.ReportSource Is Nothing Then
+        If Cr Is Nothing OrElse Cr.ReportSource Is Nothing Then
             Exit Sub
         End If
 
-        AddMail(GetPDFFile(CType(Cr.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument), CType(Cr.Tag, Cr_Tag)))
+        Dim PDFFile() As String = GetPDFFile(CType(Cr.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument), CType(Cr.Tag, Cr_Tag))
+        If PDFFile Is Nothing Then Exit Sub
+        AddMail(PDFFile)
         Trace(CType(Cr.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument), CType(Cr.Tag, Cr_Tag))
     End Sub
     Private Function GetPDFFile(ByVal Rp As CrystalDecisions.CrystalReports.Engine.ReportDocument, ByVal Cr_Tag As Cr_Tag) As String()
@@ -496,10 +503,12 @@ Partial Public Class Gutemberg
         LongName = Application.StartupPath & "\" & LongName & ".pdf"
 
         Try
-            ' An export failure is only printed to debug output, and the path is still returned.
+            ' An export failure is shown and gives Nothing, so that no mail goes without the report.
             Rp.ExportToDisk(CrystalDecisions.Shared.ExportFormatType.PortableDocFormat, LongName)
         Catch Ex As Exception
-            Debug.Print(Ex.Message)
+            Pols.StatusInformation.Text = ""
+            GlobalFunctions.PolyMessage(Ex.Message)
+            Return Nothing
         End Try
         IsPDFA(LongName)
 
@@ -562,7 +571,7 @@ Partial Public Class Gutemberg
 
         Cr = GetActiveCr()
 
-        If Cr.ReportSource Is Nothing Then
+        If Cr Is Nothing OrElse Cr.ReportSource Is Nothing Then
             Exit Sub
         End If
         Cr.Focus()
@@ -593,7 +602,7 @@ Partial Public Class Gutemberg
     End Sub
 
     Private Sub PrintDoc(ByVal Cr As CrystalDecisions.Windows.Forms.CrystalReportViewer)
-        If Cr.ReportSource Is Nothing Then
+        If Cr Is Nothing OrElse Cr.ReportSource Is Nothing Then
             Exit Sub
         End If
         Cursor.Current = Cursors.WaitCursor
@@ -606,8 +615,8 @@ Partial Public Class Gutemberg
             ' throw.
             Rp.PrintToPrinter(O_Tag._Nombre_Copie, O_Tag._Assemblées, 0, 0)
             Trace(Rp, O_Tag)
-        Catch
-
+        Catch Ex As Exception
+            GlobalFunctions.PolyMessage(Ex.Message)
         End Try
 
         Cursor.Current = Cursors.Default

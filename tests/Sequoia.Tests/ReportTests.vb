@@ -38,6 +38,19 @@ Public Class ReportTests
         Return GetType(Sequoia.Gutemberg).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New Sequoia.Gutemberg, Args)
     End Function
 
+    ''' <summary>Runs Act, closing each dialog it shows (a question or a message), as a user cancels it.</summary>
+    Private Shared Sub Cancelling(Act As Action)
+        Using T As New Timer With {.Interval = 100}
+            AddHandler T.Tick, Sub()
+                                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.Visible AndAlso X.Modal).ToList
+                                       F.Close()
+                                   Next
+                               End Sub
+            T.Start()
+            Act()
+        End Using
+    End Sub
+
     Public Sub ParamLinkFillsTheReportParameters()
         Dim G = Report("FileName", "essai.rpt", "ParamLink", "NomÐDURANDÐFalse¥ListeÐA|'B'ÐFalse¥IdÐ5e9d1c2a-0000-4000-8000-000000000001¥ClientÐSELECT TIERS FROM TIERS WHERE TIERS = 'DURAND'ÐFalse¥JourÐGETDATE()ÐFalse¥")
         Same("DURAND", Values(G, "Nom"))
@@ -45,6 +58,21 @@ Public Class ReportTests
         Same("{5e9d1c2a-0000-4000-8000-000000000001}", Values(G, "Id"))
         Same("DURAND", Values(G, "Client"))
         Same(Today, CDate(Values(G, "Jour")).Date)
+    End Sub
+
+    ''' <summary>A report whose parameter query fails leaves the viewer ready for the next one.</summary>
+    Public Sub AFailedQueryLetsTheNextReportLoad()
+        Dim G = Report("FileName", "essai.rpt", "ParamLink", "NomÐSELECT NOM FROM TABLE_INCONNUEÐFalse¥")
+        Dim Sl As New Collection From {{"essai.rpt", "FileName"}, {"NomÐDURANDÐFalse¥", "ParamLink"}}
+        Check(G.LoadData(Sl), "the next report is refused")
+        Same("DURAND", Values(G, "Nom"))
+    End Sub
+
+    ''' <summary>Cancelling the question of a {QUESTION} parameter abandons the report.</summary>
+    Public Sub CancellingAQuestionAbandonsTheReport()
+        Dim G As Sequoia.Gutemberg = Nothing
+        Cancelling(Sub() G = Report("FileName", "essai.rpt", "ParamLink", "NomÐ{QUESTION}ÐFalse¥"))
+        Same(0, G.Controls.Count, "a viewer was opened")
     End Sub
 
     Public Sub OnlyAThirdFieldTrueAsksForDispatch()
@@ -63,6 +91,14 @@ Public Class ReportTests
         Check(Printed(0).Contains("Article=CADRE") And Printed(0).Contains("Titre=Fiche") And Printed(0).Contains("Copies=2"), String.Join(" ", Printed(0)))
         Check(Printed(1).Contains("Article=ROUE") And Printed(1).Contains("Titre=Fiche"), String.Join(" ", Printed(1)))
         Same(Traces + 2, CInt(Pold.GetDataScalar("SELECT COUNT(*) FROM EVENEMENT WHERE MESSAGE = 'essai' AND ATTACHE = 'trace'")))
+    End Sub
+
+    ''' <summary>A dispatch query may give numbers, and an entry without a flag may come before the flagged one.</summary>
+    Public Sub DispatchTakesNumbersAndSkipsShortEntries()
+        Dim Before = ReportDocument.Printed.Count
+        Report("FileName", "essai.rpt", "DirectPrint", "True", "ParamLink", "TitreÐFicheÐFalse¥¥NumÐSELECT 42ÐTrue¥")
+        Same(1, ReportDocument.Printed.Count - Before)
+        Check(ReportDocument.Printed.Last.Contains("Num=42"), ReportDocument.Printed.Last)
     End Sub
 
     Public Sub IsGuidChecksTheLayout()
@@ -153,6 +189,17 @@ Public Class ReportTests
         Next
     End Sub
 
+    ''' <summary>When the PDF cannot be written (here its name is too long for a file), no mail goes without it.</summary>
+    Public Sub NoMailGoesWhenThePdfFails()
+        Dim L As New TcpListener(Net.IPAddress.Loopback, 0)
+        L.Start()
+        Pold.SetParameter("Serveur SMTP", "127.0.0.1:" & CType(L.LocalEndpoint, Net.IPEndPoint).Port)
+        Dim Mail = Task.Run(Function() Sink(L))
+        Cancelling(Sub() Report("FileName", "essai.rpt", "DirectSend", "True", "MailDestinataire", "client@example.com", "PDFName", New String("F"c, 300)))
+        Check(Not Mail.Wait(1000), "a mail went: " & If(Mail.IsCompleted, Mail.Result, ""))
+        L.Stop()
+    End Sub
+
     ''' <summary>A report added to the mail goes with the next one sent, though that one's export clears the PDFs of the program's folder.</summary>
     Public Sub AReportAddedToTheMailGoesWithTheNextMail()
         Dim L As New TcpListener(Net.IPAddress.Loopback, 0)
@@ -164,6 +211,14 @@ Public Class ReportTests
         Check(Mail.Wait(10000), "no mail")
         L.Stop()
         Check(Mail.Result.Contains("Fiche.pdf") And Mail.Result.Contains("Annexe.pdf"), Mail.Result)
+    End Sub
+
+    ''' <summary>The mail and print buttons of a viewer with no report open do nothing.</summary>
+    Public Sub MailAndPrintWithoutAReportDoNothing()
+        Dim G As New Sequoia.Gutemberg With {.Pols = New Polymorphes, .Pold = Pold}
+        G.Cmnu_Mail.PerformClick()
+        G.Cmnu_AddMail.PerformClick()
+        G.CMnu_Print.PerformClick()
     End Sub
 
     ''' <summary>A report action run in a direct mode leaves no window; a preview opens the viewer.</summary>
