@@ -13,7 +13,8 @@ Partial Public Class Gutemberg
     Private _PathExport As String = Application.StartupPath & "\Export Crystal"
 
 
-    Private _Rps As New Hashtable
+    ' The preload worker adds to it while the window reads and removes: each call is synchronized.
+    Private _Rps As Hashtable = Hashtable.Synchronized(New Hashtable)
     Private Rep As New Hashtable
 
 
@@ -121,6 +122,9 @@ Partial Public Class Gutemberg
                 Tv = ToolPanelViewType.None
             End If
 
+        Catch ex As Exception
+        End Try
+        Try
             ' With no converter path configured, the archival-PDF button stays disabled. Otherwise
             ' a bad saved value leaves it as it was.
             If _Pold.GetParameter("Chemin_Logiciel_PDFA", "") = "" Then

@@ -381,15 +381,18 @@ Partial Public Class Gutemberg
 
     Sub Clear()
 
-        _Rps = New Hashtable
+        _Rps = Hashtable.Synchronized(New Hashtable)
         _DefaultPath = Nothing
-        If Not P Is Nothing Then P = Nothing
+        ' The preload worker's own connection is left to it while it runs.
+        If Not P Is Nothing And (Bg Is Nothing OrElse Not Bg.IsBusy) Then P = Nothing
 
 
         Dim Cr As CrystalDecisions.Windows.Forms.CrystalReportViewer
         Cr = GetActiveCr()
-        Cr.ReportSource = Nothing
-        Cr.RefreshReport()
+        If Cr IsNot Nothing Then
+            Cr.ReportSource = Nothing
+            Cr.RefreshReport()
+        End If
 
         ' Cancellation is only requested. Setting Bg to Nothing is what makes the preload loop
         ' stop.

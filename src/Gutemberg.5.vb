@@ -41,6 +41,7 @@ Partial Public Class Gutemberg
             If Db.ShowDialog = DialogResult.OK Then
                 Filename = Db.FileName
             Else
+                Db.Dispose()
                 Exit Sub
             End If
             Db.Dispose()
@@ -145,12 +146,14 @@ Partial Public Class Gutemberg
 
     Private Sub TSFirstPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSFirstPage.Click
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Cr.ShowFirstPage()
         Load_Enabled_Move_Button()
     End Sub
 
     Private Sub TSLastPage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSLastPage.Click
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Cr.ShowLastPage()
         Load_Enabled_Move_Button()
     End Sub
@@ -173,6 +176,7 @@ Partial Public Class Gutemberg
         If Ts = "" Then Exit Sub
 
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Cr.SearchForText(Ts)
     End Sub
 
@@ -192,6 +196,7 @@ Partial Public Class Gutemberg
         If _Zoom < 0.25 Then _Zoom = 0
 
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Cr.Zoom(_Zoom)
         _SelectedZoom = _ListZoom.Manuel
     End Sub
@@ -227,6 +232,7 @@ Partial Public Class Gutemberg
 
     Private Sub TS_Redir_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TS_Redir.Click
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Dim Sr As CrystalDecisions.CrystalReports.Engine.ReportDocument = Cr.ReportSource
         If Sr Is Nothing Then Exit Sub
 
@@ -243,6 +249,7 @@ Partial Public Class Gutemberg
     Private Sub Ts_UpdateField_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Ts_UpdateField.Click
         If GlobalFunctions.PolyMessage("Vous allez mettre à jour et copier le document, ceci peut prendre quelques secondes." & vbCrLf & "Attendez le message suivant avant de coller le document sur un poste distant." & vbCrLf & "Voulez-vous continuer ?", "Polymorphe 2.0", MessageBoxButtons.YesNo, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1) = DialogResult.No Then Exit Sub
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Dim Sr As CrystalDecisions.CrystalReports.Engine.ReportDocument = Cr.ReportSource
         File.Copy(Sr.FileName.ToLower.Replace("rassdk://", ""), Sr.FileName.ToLower.Replace("rassdk://", "").Replace(".rpt", ".old"), True)
 
@@ -267,6 +274,7 @@ Partial Public Class Gutemberg
 
     Private Sub TSTableList_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSTableList.Click
         Dim Cr As CrystalReportViewer = GetActiveCr()
+        If Cr Is Nothing Then Exit Sub
         Dim Sr As CrystalDecisions.CrystalReports.Engine.ReportDocument = Cr.ReportSource
         If Sr Is Nothing Then Exit Sub
 
@@ -326,8 +334,8 @@ Partial Public Class Gutemberg
     Private Sub Gutemberg_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Dim Cr As CrystalReportViewer = GetActiveCr()
 
-        ' Ctrl+P prints and then traces the report.
-        If e.Control And e.KeyCode = Keys.P Then
+        ' Ctrl+P prints and then traces the report, when one is shown.
+        If e.Control And e.KeyCode = Keys.P And Cr IsNot Nothing Then
             Cr.PrintReport()
             Trace(Cr.ReportSource, Cr.Tag)
         End If
@@ -422,7 +430,7 @@ Partial Public Class Gutemberg
         For Each Dr As DataRow In Dt.Rows
             ' Bg is cleared on completion, and the loop stops once that has happened.
             If Bg Is Nothing Then Exit Sub
-            Bg.ReportProgress(Pb)
+            sender.ReportProgress(Pb)
             ' Stripping the "Stat_Cr:" prefix leaves the short name, which becomes the key in
             ' _Rps.
             St = GlobalFunctions.Isnull(Dr(0), "").ToString.Replace("Stat_Cr:", Nothing)
@@ -440,7 +448,9 @@ Partial Public Class Gutemberg
                             If _Rps Is Nothing Then _Rps = New Hashtable
                             ' The first loaded document for a short name wins, and later
                             ' duplicates are dropped.
-                            If Not _Rps.ContainsKey(St) Then _Rps.Add(St, Sr)
+                            If Not _Rps.ContainsKey(St) Then _Rps.Add(St, Sr) Else Sr.Dispose()
+                        Else
+                            Sr.Dispose()
                         End If
                     Catch ex As Exception : Exit Sub 'Erreur de chargement, problème de connexion
                     End Try
@@ -460,7 +470,7 @@ Partial Public Class Gutemberg
     End Sub
 
     Private Sub CopyReportToLocal()
-        LinkPath = _Pold.GetParameter("chemin_etat", "")
+        LinkPath = P.GetParameter("chemin_etat", "")
         If Not Directory.Exists(LinkPath) Then Exit Sub
 
         ScrutDir(LinkPath)

@@ -119,19 +119,27 @@ Partial Public Class Gutemberg
 
     ''' <summary>
     ''' Writes the redirected report to a sibling "_Sv" file and then copies it over the original.
-    ''' Close comes first to release the document before its file is overwritten.
+    ''' Close comes first to release the document before its file is overwritten. When the copy
+    ''' fails, the "_Sv" file, redirected, is loaded in its place.
     ''' </summary>
     Private Sub Save_Report(ByRef Rp As ReportDocument, ByVal _Pold As PolyData.PolyData)
 
         ' Sauvegarde du fichier .rpt 20/03/2018
         Try
             Dim S As String = Rp.FilePath
+            ' The extension is matched whatever its case: "ETAT.RPT" gives "ETAT_Sv.rpt".
+            Dim Sv As String = Replace(S, ".rpt", "_Sv.rpt", , , CompareMethod.Text)
 
-            Rp.SaveAs(Rp.FilePath.Replace(".rpt", "_Sv.rpt"), ReportFileFormat.CrystalReport)
+            Rp.SaveAs(Sv, ReportFileFormat.CrystalReport)
             Rp.Close()
 
-            File.Copy(S.Replace(".rpt", "_Sv.rpt"), S, True)
-            File.Delete(S.Replace(".rpt", "_Sv.rpt"))
+            Try
+                File.Copy(Sv, S, True)
+                File.Delete(Sv)
+            Catch ex As Exception
+                S = Sv
+                _Pols.StatusInformation.Text = "Problème de recopie de l'état " & Rp.Name & " vérifiez vos droits sur le dossier Séquoia"
+            End Try
             ' Load gives a fresh document, so the logon is applied again after reloading.
             Rp.Load(S)
             Dim I As Integer
@@ -191,10 +199,10 @@ Partial Public Class Gutemberg
                     ' Columns 2 and 3, when present and numeric, are the target width and height
                     ' in centimetres.
                     If Dt.Columns.Count > 2 Then
-                        If IsNumeric(Dt.Rows(I).Item(2)) Then WI = CInt(Dt.Rows(I).Item(2))
+                        If IsNumeric(Dt.Rows(I).Item(2)) Then WI = CInt(Dt.Rows(I).Item(2)) Else WI = 0
                     End If
                     If Dt.Columns.Count > 3 Then
-                        If IsNumeric(Dt.Rows(I).Item(3)) Then HE = CInt(Dt.Rows(I).Item(3))
+                        If IsNumeric(Dt.Rows(I).Item(3)) Then HE = CInt(Dt.Rows(I).Item(3)) Else HE = 0
                     End If
 
                     If Dt.Columns.Contains("ROTATION") Then
@@ -269,7 +277,7 @@ Partial Public Class Gutemberg
                     N_R = DtImage.NewRow
                     N_R.Item("ID") = Dt.Rows(I).Item(0)
                     If Dt.Columns.Contains("CODE_BARRE_2D") Then
-                        Bmp = GetBarCode2D(Dt.Rows(I)("CODE_BARRE_2D"))
+                        Bmp = GetBarCode2D(_Pold.IsNull(Dt.Rows(I)("CODE_BARRE_2D"), ""))
                         If Bmp IsNot Nothing Then
                             ' ConvertImage takes a file name, so the bitmap goes through a file in
                             ' the startup folder, read back at 150 dpi.
@@ -322,6 +330,7 @@ Partial Public Class Gutemberg
         Do Until OK
             B = CType(GetImg2D(Data), Bitmap)
             OK = TestBarCode2D(B)
+            If Not OK Then B.Dispose()
             QTy = QTy + 1
             If QTy = 25 Then Return Nothing
         Loop
@@ -425,8 +434,10 @@ Partial Public Class Gutemberg
             BMS = New MemoryStream
 
             Try
-                C = New Bitmap(B.GetThumbnailImage(CInt(IIf(Width <> B.Width, Width, B.Width)), _
-                                                   CInt(IIf(Height <> B.Height, Height, B.Height)), F, New System.IntPtr(0)))
+                Using Th As Image = B.GetThumbnailImage(CInt(IIf(Width <> B.Width, Width, B.Width)), _
+                                                   CInt(IIf(Height <> B.Height, Height, B.Height)), F, New System.IntPtr(0))
+                    C = New Bitmap(Th)
+                End Using
 
             Catch ex As Exception
                 ' If thumbnail creation throws, the source bitmap is kept at full size and is
@@ -484,6 +495,9 @@ Partial Public Class Gutemberg
 
             Catch ex As Exception
                 Debug.Print(ex.Message & vbNewLine & "Fichier : " & FileName)
+                BMS.Dispose()
+                B.Dispose()
+                C.Dispose()
                 Return Nothing
             End Try
 

@@ -215,4 +215,68 @@ Public Class ReportTests
             Return Data.ToString
         End Using
     End Function
+
+    ''' <summary>Without a saved zoom, the archival-PDF button is still set up: disabled with no converter.</summary>
+    Public Sub WithNoSavedZoomThePdfaButtonFollowsItsConverter()
+        Pold.ExecuteQuery("DELETE FROM SYS_CONFIG2 WHERE PARAMETRE = 'Gutemberg_Zoom'")
+        Check(Not Report("FileName", "essai.rpt").TSPDFA.Enabled)
+    End Sub
+
+    ''' <summary>A report redirected to the base whose file cannot be replaced (open elsewhere) is still shown, redirected.</summary>
+    Public Sub ARedirectedReportWhoseFileIsInUseStaysLoaded()
+        Dim F = Path.Combine(Folder, "autre_base.rpt")
+        File.WriteAllText(F, "Server=ailleurs" & vbLf & "Database=AUTRE" & vbLf & "Table=ARTICLE" & vbLf)
+        Using Open As New FileStream(F, FileMode.Open, FileAccess.Read, FileShare.Read)
+            Dim Rd As ReportDocument = CType(Report("FileName", "autre_base.rpt").Controls(0), CrystalDecisions.Windows.Forms.CrystalReportViewer).ReportSource
+            Check(Rd.IsLoaded, "the report is closed")
+            Same(Pold.DataBase, Rd.DataSourceConnections(0).DatabaseName)
+        End Using
+    End Sub
+
+    ''' <summary>A row without width takes its image's own, not the width of the row before.</summary>
+    Public Sub LoadImageGivesEachRowItsOwnSize()
+        If GlobalFunctions.StProgress Is Nothing Then GlobalFunctions.StProgress = New ToolStripProgressBar
+        Using B As New Bitmap(200, 100)
+            B.SetResolution(96, 96)
+            B.Save(Path.Combine(Folder, "image27.png"), Imaging.ImageFormat.Png)
+        End Using
+        Dim F = Folder & "\image27.png"
+        Call New Sequoia.Gutemberg().LoadImage("SELECT 'R27A' AS ID, '" & F & "' AS CHEMIN, 5 AS LARGEUR UNION ALL SELECT 'R27B', '" & F & "', NULL", Pold, New Polymorphes)
+        Using I As New Bitmap(New MemoryStream(CType(Pold.GetDataScalar("SELECT IMAGE FROM IMAGE WHERE ID = 'R27B'"), Byte())))
+            Same(200, I.Width)
+        End Using
+    End Sub
+
+    ''' <summary>A row with neither path nor 2D code gives an image row without image, and no error box.</summary>
+    Public Sub LoadImageTakesARowWithNoPathNorCode()
+        If GlobalFunctions.StProgress Is Nothing Then GlobalFunctions.StProgress = New ToolStripProgressBar
+        Dim Shown = False
+        Dim Watch As New Threading.Thread(Sub()
+                                              For i = 1 To 100
+                                                  Threading.Thread.Sleep(100)
+                                                  For Each M In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox")).ToList
+                                                      Shown = True
+                                                      M.BeginInvoke(Sub() M.Close())
+                                                  Next
+                                              Next
+                                          End Sub) With {.IsBackground = True}
+        Watch.Start()
+        Call New Sequoia.Gutemberg().LoadImage("SELECT 'R30' AS ID, NULL AS CHEMIN, NULL AS CODE_BARRE_2D", Pold, New Polymorphes)
+        Check(Not Shown, "an error box")
+        Same(1, Pold.GetDataScalar("SELECT COUNT(*) FROM IMAGE WHERE ID = 'R30' AND IMAGE IS NULL"))
+    End Sub
+
+    Public Sub ClearWithNoReportShownStopsThePreload()
+        Dim G As New Sequoia.Gutemberg
+        G.Clear()
+        Check(G.Bg Is Nothing)
+    End Sub
+
+    ''' <summary>Ctrl+P once every report is closed prints nothing, and fails not.</summary>
+    Public Sub CtrlPWithNoReportOpenPrintsNothing()
+        Dim G = Report("FileName", "essai.rpt"), Printed = ReportDocument.Printed.Count
+        G.TSClosedAll.PerformClick()
+        GetType(Sequoia.Gutemberg).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(G, {New KeyEventArgs(Keys.Control Or Keys.P)})
+        Same(Printed, ReportDocument.Printed.Count)
+    End Sub
 End Class
