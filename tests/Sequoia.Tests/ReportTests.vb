@@ -250,18 +250,19 @@ Public Class ReportTests
     ''' <summary>A row with neither path nor 2D code gives an image row without image, and no error box.</summary>
     Public Sub LoadImageTakesARowWithNoPathNorCode()
         If GlobalFunctions.StProgress Is Nothing Then GlobalFunctions.StProgress = New ToolStripProgressBar
-        Dim Shown = False
+        Dim Shown = False, Done = False
         Dim Watch As New Threading.Thread(Sub()
-                                              For i = 1 To 100
+                                              Do Until Done
                                                   Threading.Thread.Sleep(100)
                                                   For Each M In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox")).ToList
                                                       Shown = True
                                                       M.BeginInvoke(Sub() M.Close())
                                                   Next
-                                              Next
+                                              Loop
                                           End Sub) With {.IsBackground = True}
         Watch.Start()
         Call New Sequoia.Gutemberg().LoadImage("SELECT 'R30' AS ID, NULL AS CHEMIN, NULL AS CODE_BARRE_2D", Pold, New Polymorphes)
+        Done = True
         Check(Not Shown, "an error box")
         Same(1, Pold.GetDataScalar("SELECT COUNT(*) FROM IMAGE WHERE ID = 'R30' AND IMAGE IS NULL"))
     End Sub
