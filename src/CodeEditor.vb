@@ -116,7 +116,7 @@ Public Class CodeEditor
         NewNode.ImageIndex = NVar.ImageIndex
         NewNode.SelectedImageIndex = NVar.SelectedImageIndex
 
-        NewNode = NVar.Nodes.Add("PARENT_NOMBRE_BRUT_SP")
+        NewNode = NVar.Nodes.Add("NOMBRE_BRUT_SP")
         NewNode.ToolTipText = "Nombre qui se trouve sur le lien de nomenclature courant, qui n'est pas pondéré par le coeff de perte du composant du lien courant."
         NewNode.ImageIndex = NVar.ImageIndex
         NewNode.SelectedImageIndex = NVar.SelectedImageIndex
@@ -151,7 +151,7 @@ Public Class CodeEditor
         NewNode.ImageIndex = NVar.ImageIndex
         NewNode.SelectedImageIndex = NVar.SelectedImageIndex
 
-        NewNode = NVar.Nodes.Add("Iif({Votre_Variable} > 500,{Votre_Variable} + 100,{Votre_Varaible} + 200)")
+        NewNode = NVar.Nodes.Add("Iif({Votre_Variable} > 500,{Votre_Variable} + 100,{Votre_Variable} + 200)")
         NewNode.ToolTipText = "Formule pré construite avec incorporation de variable de type Numérique"
         NewNode.ForeColor = Color.Blue
         NewNode.ImageIndex = NVar.ImageIndex
@@ -297,6 +297,7 @@ Public Class CodeEditor
                 RTB.Text = reader.ReadToEnd()
             End Using
         End If
+        ofd.Dispose()
         RTB.ColorAll()
     End Sub
 
@@ -306,10 +307,10 @@ Public Class CodeEditor
         sfd.DefaultExt = "Vb"
         If sfd.ShowDialog() = DialogResult.OK Then
             Try
-                Dim writer As New StreamWriter(sfd.FileName)
-                writer.Write(RTB.Text)
-                writer.Flush()
-                writer.Close()
+                Using writer As New StreamWriter(sfd.FileName)
+                    writer.Write(RTB.Text)
+                    writer.Flush()
+                End Using
             Catch ex As Exception
                 PolymorpheRévolution.GlobalFunctions.PolyMessage(ex.Message, "Polymorphe 2.0", MessageBoxButtons.OK, MessageBoxIcon.Asterisk, MessageBoxDefaultButton.Button1)
             End Try

@@ -52,4 +52,11 @@ Public Class FormulaTests
         GlobalFunctions.ReplaceAccodance(Nothing, S)
         Same("{ARTICLE}", S, "no screen, nothing replaced")
     End Sub
+
+    Public Sub TheCodeEditorOffersTheCountOfTheCurrentLink()
+        Dim E As New Sequoia.CodeEditor(New PolyData.PolyData(Nothing), Nothing)
+        E.LoadData()
+        Dim Names = E.TRV.Nodes(2).Nodes.Cast(Of TreeNode).Select(Function(N) N.Text).ToList
+        Check(Names.Contains("NOMBRE_BRUT_SP") AndAlso Names.Distinct.Count = Names.Count, String.Join(" ", Names))
+    End Sub
 End Class
