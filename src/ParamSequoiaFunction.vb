@@ -15,6 +15,9 @@ Public Class ParamSequoiaFunction
     Public Overrides Sub Clear()
         CbFunction.SelectedItem = Nothing
         Dg.Rows.Clear()
+        ' The rows of the action loaded before are let go, so SaveData adds those of the next one.
+        CbFunction.Tag = Nothing
+        Dg.Tag = Nothing
     End Sub
 
     Public Overrides Sub LoadData(G As Guid)
@@ -24,7 +27,8 @@ Public Class ParamSequoiaFunction
         _G = G
         _Dt = Pold.GetDataQuery("SELECT * FROM SYS_ACTION_PARAM2 WHERE ID_ACTION = '" & G.ToString & "'", "SYS_ACTION_PARAM2", True, False, False)
 
-        For Each r As DataRow In _Dt.Rows
+        ' "Id" sorts before "Parameter", so the grid rows exist when the values are written.
+        For Each r As DataRow In _Dt.Select("", "PARAMETRE")
             Try
                 ' Option Compare Text makes these string cases match without regard to case.
                 Select Case r("PARAMETRE")
@@ -97,6 +101,7 @@ Public Class ParamSequoiaFunction
 
     Private Sub LoadList()
         Dim listmeth = _Sq.GetType.GetMethods
+        CbFunction.Items.Clear()
         For Each m As System.Reflection.MemberInfo In listmeth
             If m.Name.StartsWith("Sq_") Then CbFunction.Items.Add(m.Name)
         Next
@@ -125,6 +130,7 @@ Public Class ParamSequoiaFunction
             If w.ShowDialog = Windows.Forms.DialogResult.OK Then
                 Dg.Item(2, Dg.SelectedCells(0).RowIndex).Value = w.Result
             End If
+            w.Dispose()
         Catch
         End Try
     End Sub

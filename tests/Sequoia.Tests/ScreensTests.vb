@@ -268,6 +268,31 @@ Public Class ScreensTests
         AppDomain.CurrentDomain.SetData("DataDirectory", Nothing)
     End Sub
 
+    Public Sub ParamSequoiaFunctionReadsValuesStoredBeforeTheFunctionName()
+        Dim Id = Guid.NewGuid
+        P.ExecuteQuery("INSERT INTO SYS_ACTION2 (ID, LIBELLE, TYPE) VALUES ('" & Id.ToString & "', 'SCR', 'Fonction Séquoia')")
+        P.ExecuteQuery("INSERT INTO SYS_ACTION_PARAM2 (ID_ACTION, PARAMETRE, VALEUR) VALUES ('" & Id.ToString & "', 'Parameter', '/tmp/b')")
+        P.ExecuteQuery("INSERT INTO SYS_ACTION_PARAM2 (ID_ACTION, PARAMETRE, VALEUR) VALUES ('" & Id.ToString & "', 'Id', 'Sq_Finalisation')")
+        Dim Pa As New Sequoia.ParamSequoiaFunction With {.Pold = P}
+        Pa.LoadData(Id)
+        Same("/tmp/b", Pa.Dg(2, 0).Value)
+    End Sub
+
+    Public Sub ParamSequoiaFunctionClearedForANewActionLeavesTheOtherOnesRows()
+        Dim Ids = {Guid.NewGuid, Guid.NewGuid}
+        P.ExecuteQuery("INSERT INTO SYS_ACTION2 (ID, LIBELLE, TYPE) VALUES ('" & Ids(0).ToString & "', 'SCR', 'Fonction Séquoia'), ('" & Ids(1).ToString & "', 'SCR', 'Fonction Séquoia')")
+        Dim Pa As New Sequoia.ParamSequoiaFunction With {.Pold = P}
+        Pa.LoadData(Ids(0))
+        Pa.CbFunction.SelectedItem = "Sq_Finalisation"
+        Pa.SaveData()
+        Pa.LoadData(Ids(0))
+        Pa.Clear()
+        Pa.LoadData(Ids(1))
+        Pa.CbFunction.SelectedItem = "Sq_Config"
+        Pa.SaveData()
+        Same("Sq_Finalisation|Sq_Config", Rows("SELECT VALEUR FROM SYS_ACTION_PARAM2 WHERE PARAMETRE = 'Id' AND ID_ACTION IN ('" & Ids(0).ToString & "', '" & Ids(1).ToString & "') ORDER BY VALEUR DESC"))
+    End Sub
+
     Public Sub FinalisationCopiesTheBaseThenStopsWithoutSqlServer()
         Dim Src = Path.Combine(Path.GetTempPath, "SCR_SRC"), Dst = Path.Combine(Path.GetTempPath, "SCR_DST")
         Directory.CreateDirectory(Src)
