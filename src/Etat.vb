@@ -32,6 +32,10 @@ Public Class Etat
         Me.TxtPJ.Text = Nothing
         Me.TxtPDFName.Text = Nothing
         Me.ChkBloquerImp.Checked = False
+        ' The rows of the action loaded before are let go, so SaveData adds those of the next one.
+        For Each C As Control In New Control() {Me.TxtFileName, Me.RBImpression, Me.Ch_QCrystal, Me.DUD, Me.Chk_Assemblees, Me.TxtImage, Me.TxtTrace, Me.TxtDocAssociés, Me.RBMail, Me.Ch_VisuMail, Me.TxtDestinataire, Me.TxtObjet, Me.TxtMessage, Me.TxtPJ, Me.TxtPDFName, Me.TxtSubjectMail, Me.TxtBodyMail, Me.ChkBloquerImp, Me.Ch_NewTab, Me.Txt_TitleTab, Me.Cb_PrintName, Me.Cb_PaperSize, Me.RBExportPDF, Me.Txt_ExportPDFFile, Me.TxtCc, Me.TxtCCi, Me.dg}
+            C.Tag = Nothing
+        Next
     End Sub
 
     Public Overrides Sub LoadData(G As Guid)
@@ -362,9 +366,8 @@ Public Class Etat
             ' An unset Disp cell is written as False, so every saved row always has three fields.
             Val += GlobalFunctions.Isnull(Me.dg(2, i).Value, False).ToString() + "¥"
         Next
-        ' If the grid has no rows, Val stays Nothing and the stored VALEUR is left as it was, not
-        ' emptied.
-        If Val <> Nothing Then Dr("VALEUR") = Val
+        ' If the grid has no rows, Val stays Nothing and the stored VALEUR is emptied.
+        Dr("VALEUR") = GlobalFunctions.Isnull(Val, "")
         Me._Pold.SaveDatarow(Dr, False, 0, "")
     End Sub
 
@@ -382,12 +385,11 @@ Public Class Etat
     End Function
 
     ''' <summary>
-    ''' Full path of a report name under the "chemin_etat" folder; Nothing gives the folder itself
-    ''' (lowercased, as Button1_Click compares it with a lowercased file name), and a name that is
-    ''' already a full path is kept.
+    ''' Full path of a report name under the "chemin_etat" folder; Nothing gives the folder itself,
+    ''' and a name that is already a full path is kept.
     ''' </summary>
     Private Function GetFilename(ByVal Name As String) As String
-        Dim Folder As String = Me._Pold.GetParameter("chemin_etat", "").ToString.ToLower
+        Dim Folder As String = Me._Pold.GetParameter("chemin_etat", "").ToString
         If Name = "" Then Return Folder
         If IO.Path.IsPathRooted(Name) Then Return Name
         Return Folder & "\" & Name
@@ -399,11 +401,13 @@ Public Class Etat
         Dim Rpt As String = GetFilename(Me.TxtFileName.Text)
         ' A missing report file leaves the grid untouched.
         If Not IO.File.Exists(Rpt) Then
+            Rd.Dispose() : Cursor.Current = Cursors.Default
             Exit Sub
         End If
         Try
             Rd.Load(Rpt)
         Catch ex As Exception
+            Rd.Dispose() : Cursor.Current = Cursors.Default
             MsgBox(ex.Message)
             Exit Sub
         End Try
@@ -414,7 +418,7 @@ Public Class Etat
             Col.Add((Me._Pold.IsNull(Row.Cells("VALEUR").Value, "")).ToString, Row.Cells("PARAMETRE").Value.ToString, Nothing, Nothing)
         Next
         Me.dg.Rows.Clear()
-        Dim i As Integer
+        Dim i, Tries As Integer
         Dim oParam As ParameterFieldDefinition
         While True
             Try
@@ -434,7 +438,10 @@ Public Class Etat
                     End If
                 Next
             Catch ex As System.Runtime.InteropServices.COMException
-                Continue While
+                ' The engine's error is retried a few times only, then shown.
+                Tries += 1
+                If Tries < 3 Then Continue While
+                MsgBox(ex.Message)
             End Try
             Exit While
         End While
@@ -480,10 +487,10 @@ Public Class Etat
         [Of].InitialDirectory = GetFilename(Nothing)
         [Of].Filter = "Crystal Reports|*.rpt"
         If [Of].ShowDialog = DialogResult.OK Then
-            ' The stored name is lowercased, and the folder from GetFilename(Nothing) plus "\" is
-            ' removed, so a report in that folder is saved as a relative name. A file elsewhere
-            ' keeps its full path.
-            Me.TxtFileName.Text = [Of].FileName.ToLower.Replace(GetFilename(Nothing) & "\", "")
+            ' The stored name is lowercased, and the folder from GetFilename(Nothing) plus the
+            ' separator is removed, so a report in that folder is saved as a relative name. A file
+            ' elsewhere keeps its full path.
+            Me.TxtFileName.Text = [Of].FileName.ToLower.Replace(GetFilename(Nothing).ToLower & IO.Path.DirectorySeparatorChar, "")
             Me.LoadReportParam()
         End If
         [Of].Dispose()
@@ -499,9 +506,9 @@ Public Class Etat
             Exit Sub
         End If
         Try
-            ' The link opens the file under the "chemin_etat" folder. Any failure to start it is
-            ' shown as an invalid document.
-            Process.Start(Me._Pold.GetParameter("chemin_etat", "") + "\" + Me.TxtFileName.Text)
+            ' The link opens the file under the "chemin_etat" folder, or a full path as it is. Any
+            ' failure to start it is shown as an invalid document.
+            Process.Start(GetFilename(Me.TxtFileName.Text))
         Catch ex As Exception
             PolyMessage("Document non valide", "Polymorphe 2.0", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
         End Try

@@ -101,6 +101,35 @@ Public Class ReportTests
         Same("True", E.dg(2, 1).Value)
     End Sub
 
+    Public Sub EtatListsTheParametersOfAReportInAFolderWithCapitals()
+        Dim Caps = Path.Combine(Path.GetTempPath(), "Sequoia-Etats-Maj")
+        Directory.CreateDirectory(Caps)
+        File.WriteAllText(Path.Combine(Caps, "essai.rpt"), "Parameter=Jour;DateField;Jour;" & vbLf)
+        Pold.SetParameter("chemin_etat", Caps)
+        Dim E As New Sequoia.Etat(Pold.ConnnectionString)
+        E.TxtFileName.Text = "essai.rpt"
+        E.BtnRefresh.PerformClick()
+        Same(1, E.dg.Rows.Count)
+        Same("Jour", E.dg(0, 0).Value)
+    End Sub
+
+    Public Sub EtatClearedForANewActionLeavesTheOtherOnesRows()
+        Dim Ids = {Guid.NewGuid, Guid.NewGuid}
+        Pold.ExecuteQuery("INSERT INTO SYS_ACTION2 (ID, LIBELLE, TYPE) VALUES ('" & Ids(0).ToString & "', 'Un', 'Etat'), ('" & Ids(1).ToString & "', 'Deux', 'Etat')")
+        Dim E As New Sequoia.Etat(Pold.ConnnectionString)
+        E.LoadData(Ids(0))
+        E.TxtFileName.Text = "essai.rpt"
+        E.SaveData()
+        E.LoadData(Ids(0))
+        E.Clear()
+        E.LoadData(Ids(1))
+        E.TxtFileName.Text = "autre.rpt"
+        E.SaveData()
+        For i = 0 To 1
+            Same({"essai.rpt", "autre.rpt"}(i), Pold.GetDataScalar("SELECT VALEUR FROM SYS_ACTION_PARAM2 WHERE PARAMETRE = 'FileName' AND ID_ACTION = '" & Ids(i).ToString & "'"))
+        Next
+    End Sub
+
     ''' <summary>Centimetres become pixels at the image's resolution, capped by the given one (a 96 dpi image here).</summary>
     Public Sub ConvertImageSizesInCentimetresAndRotates()
         Dim F = Path.Combine(Folder, "image.png")
