@@ -105,6 +105,7 @@ Public Class C_Besoin_Graphique
         Start = Now
         _Quest = Quest
         _Qte = Qte
+        _En_cours = True
         Bg.RunWorkerAsync()
     End Sub
     Private Sub TestCB()
@@ -250,6 +251,9 @@ Public Class C_Besoin_Graphique
             Bg.ReportProgress(100, "2Calcul des besoins terminé -Début : " & Start.ToString("HH:mm") & "-Fin : " & Now.ToString("HH:mm") & "-Durée : " & Math.Floor(CDec(SecTotal / 60)).ToString & " Min. " & CInt(SecTotal - (Math.Floor(CDec(SecTotal / 60)) * 60)).ToString & " Sec.")
         Catch ex As Exception
             GlobalFunctions.PolyMessage(ex.Message, "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, 64, Windows.Forms.MessageBoxDefaultButton.Button1)
+            ' The header blocked for this calculation is released, or every later calculation on
+            ' it would be refused.
+            _Pold.GetDataQuery("UPDATE ET_GLOBAL SET BLOQUE=0 WHERE ET_GLOBAL=@p0", , , , , , {_Et_Global})
         End Try
         Calculate = False
     End Sub
@@ -312,7 +316,7 @@ Public Class C_Besoin_Graphique
         Dim OldLg_Globale As String = ""
         Dim i As Integer
         For i = 0 To dt.Rows.Count - 1
-            If Bg IsNot Nothing Then Bg.ReportProgress((((i + 1) * 100) / dt.Rows.Count), "1Niveau : " + Niveau.ToString + ", Article : " + dt.Rows(i).Item("ARTICLE") + ", Composant : " + dt.Rows(i).Item("COMPOSANT").ToString.Replace(vbNewLine, " "))
+            If Bg IsNot Nothing Then Bg.ReportProgress((((i + 1) * 100) / dt.Rows.Count), "3Niveau : " + Niveau.ToString + ", Article : " + dt.Rows(i).Item("ARTICLE") + ", Composant : " + dt.Rows(i).Item("COMPOSANT").ToString.Replace(vbNewLine, " "))
             If (OldCle <> GlobalFunctions.Isnull(dt.Rows(i).Item("PARENT_CLE"), "")) Or (OldLg_Globale <> dt.Rows(i).Item("LG_GLOBALE").ToString) Then
                 OldCle = GlobalFunctions.Isnull(dt.Rows(i).Item("PARENT_CLE"), "")
                 OldLg_Globale = dt.Rows(i).Item("LG_GLOBALE").ToString
@@ -346,7 +350,7 @@ Public Class C_Besoin_Graphique
                 ' evaluated. Only the first matching configured variable, ordered by LIGNE,
                 ' receives the value.
                 Variables = _Pold.GetDataQuery("SELECT * FROM NOMENCLATURE_MAJ_VARIABLE WHERE ID_NOMENCLATURE = '" & OriginDr.Item("NOMENCLATURE").ToString & "'", "NOMENCLATURE_MAJ_VARIABLE", False, , True)
-                If Variables IsNot Nothing Then
+                If Variables IsNot Nothing And Liste_Variables IsNot Nothing Then
                     For Each drX As Data.DataRow In Variables.Rows
                         If Not IsDBNull(drX.Item("FORMULE")) And Not IsDBNull(drX.Item("VARIABLE")) Then
                             Dim RowVariables As DataRow()
@@ -767,14 +771,14 @@ Public Class C_Besoin_Graphique
         Dim Ch_Public_Function As String = "Public Function "
         Dim Ch_Numero1 As String = "()"
         Dim Deb As Integer = Fonction.LastIndexOf(Ch_Public_Function)
-        Dim Fin As Integer = Fonction.LastIndexOf(Ch_Numero1)
+        Dim Fin As Integer = Fonction.IndexOf(Ch_Numero1, Deb + 1)
         If Deb = -1 Then
             Return Nothing
         ElseIf Fin = -1 Then
             Return Nothing
         Else
             ' 16 is the length of "Public Function ", so the name starts just after it.
-            Return Fonction.Substring(Deb + 16, Fin - 16)
+            Return Fonction.Substring(Deb + 16, Fin - Deb - 16)
         End If
     End Function
     Private Sub Bg_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles Bg.ProgressChanged

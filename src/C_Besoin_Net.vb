@@ -144,7 +144,7 @@ Public Class C_Besoin_Net
 
                         'Création des lignes de gamme de l'OF Prévisionnel
                         _Pold.ExecuteQuery("INSERT LG_GLOBALE (ET_GLOBAL, LG_GLOBALE, ARTICLE, LOCALISATION)" &
-                        " SELECT '" & GUID_OF.ToString & "', '" & GUID_LC.ToString & "', '" & Dr("COMPOSANT").ToString.Replace("'", "''") & "', '" & IIf(Tb_Calcul_Besoins.Columns.Contains("LOCALISATION"), Dr("LOCALISATION"), "").ToString.Replace("'", "''") & "'", False, 0)
+                        " SELECT '" & GUID_OF.ToString & "', '" & GUID_LC.ToString & "', '" & Dr("COMPOSANT").ToString.Replace("'", "''") & "', '" & If(Tb_Calcul_Besoins.Columns.Contains("LOCALISATION"), Dr("LOCALISATION"), "").ToString.Replace("'", "''") & "'", False, 0)
                         'Réapprovisionnement du stock sur la LG
                         _Pold.ExecuteQuery("UPDATE LG_GLOBALE SET QUANTITE_U_STOCK = " & (-Best_Net).ToString & " WHERE LG_GLOBALE = '" & GUID_LC.ToString & "'", False, 0)
 
@@ -173,7 +173,7 @@ Public Class C_Besoin_Net
 
                     'Création des lignes de gamme de l'OF Prévisionnel
                     _Pold.ExecuteQuery("INSERT LG_GLOBALE (ET_GLOBAL, LG_GLOBALE, ARTICLE, LOCALISATION)" &
-                    " SELECT '" & GUID_OF.ToString & "', '" & GUID_LC.ToString & "', '" & Dr("COMPOSANT").ToString.Replace("'", "''") & "', '" & IIf(Tb_Calcul_Besoins.Columns.Contains("LOCALISATION"), Dr("LOCALISATION"), "").ToString.Replace("'", "''") & "'", False, 0)
+                    " SELECT '" & GUID_OF.ToString & "', '" & GUID_LC.ToString & "', '" & Dr("COMPOSANT").ToString.Replace("'", "''") & "', '" & If(Tb_Calcul_Besoins.Columns.Contains("LOCALISATION"), Dr("LOCALISATION"), "").ToString.Replace("'", "''") & "'", False, 0)
                     'Réapprovisionnement du stock sur la LG
                     _Pold.ExecuteQuery("UPDATE LG_GLOBALE SET QUANTITE_U_STOCK = " & (-Best_Net).ToString & " WHERE LG_GLOBALE = '" & GUID_LC.ToString & "'", False, 0)
 
@@ -195,6 +195,7 @@ Public Class C_Besoin_Net
                     ' Shown from the window's own thread: a second message loop on this worker paints
                     ' at the same time as the window's and crashes the drawing library.
                     Invoke(Sub() Bf_BN.ShowDialog())
+                    Invoke(Sub() Bf_BN.Dispose())
                 End If
                 ' The dialog resets the cursor, so the wait cursor is set again.
                 Cursor.Current = Cursors.WaitCursor
@@ -242,6 +243,8 @@ Public Class C_Besoin_Net
     Private Sub Bg_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles Bg.RunWorkerCompleted
         ' Cleared before Close, or FormClosing would cancel it.
         _En_cours = False
+        ' An error that stopped the calculation is shown, as the forecast orders made so far stay.
+        If e.Error IsNot Nothing Then PolymorpheRévolution.GlobalFunctions.PolyMessage(e.Error.Message, "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, 64, Windows.Forms.MessageBoxDefaultButton.Button1)
         Me.Close()
 
 

@@ -23,9 +23,10 @@ Public Class BesoinTests
         B.ShowDialog()
     End Sub
 
-    ''' <summary>Runs Act and closes the first message box shown within 30 s (on any thread); gives its title.</summary>
+    ''' <summary>Runs Act and closes the first message box shown while it runs, within 30 s (on any thread); gives its title.</summary>
     Private Function Answer(Act As Action) As String
         Dim Title As String = Nothing
+        Dim Done As Boolean = False
         Dim Watch As New Threading.Thread(Sub()
                                               For i = 1 To 300
                                                   Threading.Thread.Sleep(100)
@@ -33,11 +34,12 @@ Public Class BesoinTests
                                                       Title = F.Text
                                                       F.BeginInvoke(Sub() F.Close())
                                                   Next
-                                                  If Title IsNot Nothing Then Exit For
+                                                  If Title IsNot Nothing OrElse Done Then Exit For
                                               Next
                                           End Sub) With {.IsBackground = True}
         Watch.Start()
         Act()
+        Done = True
         Return Title
     End Function
 
@@ -97,5 +99,62 @@ Public Class BesoinTests
         N.StartCalcul()
         N.ShowDialog()
         Same("1500 5", Rows("SELECT V.LONGUEUR, T.BESOIN_BRUT_SP / V.BESOIN_BRUT_SP FROM ET_GLOBAL E INNER JOIN LG_GLOBALE L ON L.ET_GLOBAL = E.ET_GLOBAL AND L.ARTICLE = 'PORTAIL' INNER JOIN BESOIN V ON V.LG_GLOBALE = L.LG_GLOBALE AND V.COMPOSANT = 'VANTAIL' INNER JOIN BESOIN T ON T.LG_GLOBALE = L.LG_GLOBALE AND T.COMPOSANT = 'TUBE' WHERE E.TYPE = 'OF Prévisionnel' AND E.CREATEUR = user_name()"), "leaves of 1500 mm, 5 m of tube each")
+    End Sub
+
+    Public Sub AFunctionFormulaIsCompiledUnderItsOwnName()
+        Dim B As New Sequoia.C_Besoin_Graphique(Cs, Nothing, Nothing)
+        Same("Surface", B.Nom_Fonction("' Surface en m²" & vbLf & "Public Function Surface() As Object" & vbLf & "Return Math.Round(Now().Second / 60)" & vbLf & "End Function"))
+    End Sub
+
+    Public Sub AFailedCalculationReleasesItsHeader()
+        P.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000006', 'Commande', 'BT6', 0);
+            INSERT INTO LG_GLOBALE (ET_GLOBAL, LIGNE, ARTICLE, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000006', 1, 'VELO', 1)")
+        P.ExecuteQuery("CREATE OR REPLACE FUNCTION Post_CalculBesoin(p_et_global uuid) RETURNS void LANGUAGE sql AS 'SELECT 1 / 0'")
+        Try
+            Same("Polymorphe 2.0", Answer(Sub() Explode("b7e50000-0000-4000-8000-000000000006")))
+        Finally
+            P.ExecuteQuery("CREATE OR REPLACE FUNCTION Post_CalculBesoin(p_et_global uuid) RETURNS void LANGUAGE sql AS ''")
+        End Try
+        Same("0", Rows("SELECT BLOQUE FROM ET_GLOBAL WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000006'"))
+    End Sub
+
+    Public Sub AVariableSetByALinkOfALineWithoutAnswersIsPassedOver()
+        P.ExecuteQuery("INSERT INTO ARTICLE (ARTICLE, COEFF_PERTE) VALUES ('BT_MAJ', 1);
+            INSERT INTO NOMENCLATURE (NOMENCLATURE, ARTICLE, SOUS_ORDRE, COMPOSANT, QUANTITE) VALUES ('b7e50000-0000-4000-8000-000000000071', 'BT_MAJ', 1, 'JANTE', '2');
+            INSERT INTO NOMENCLATURE_MAJ_VARIABLE (ID_NOMENCLATURE, VARIABLE, FORMULE) VALUES ('b7e50000-0000-4000-8000-000000000071', 'LARGEUR', '500');
+            INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000007', 'Commande', 'BT7', 0);
+            INSERT INTO LG_GLOBALE (ET_GLOBAL, LIGNE, ARTICLE, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000007', 1, 'BT_MAJ', 1)")
+        Same(Nothing, Answer(Sub() Explode("b7e50000-0000-4000-8000-000000000007")))
+        Same("BT_MAJ 1|JANTE 2", Rows("SELECT COMPOSANT, BESOIN_BRUT FROM BESOIN WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000007' ORDER BY CLE"))
+    End Sub
+
+    Public Sub NetNeedsTakeAStoredQueryWithoutLocation()
+        P.ExecuteQuery("INSERT INTO ARTICLE (ARTICLE, COEFF_PERTE, STOCK_MINI) VALUES ('BTL_A', 1, 3);
+            INSERT INTO NOMENCLATURE (ARTICLE, SOUS_ORDRE, COMPOSANT, QUANTITE) VALUES ('BTL_A', 1, 'TUBE', '1');
+            INSERT INTO STOCK_MVT (ARTICLE, LOCALISATION, QUANTITE, NON_DISPO) VALUES ('BTL_A', 'MAG', 1, 0);
+            INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, DATE_LIVRAISON_SOUHAITEE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000008', 'Commande', 'BT8', '2031-03-10', 0);
+            INSERT INTO LG_GLOBALE (ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000008', 1, 'BTL_A', 'MAG', 4)")
+        P.SetParameter("Gestion_Stock_Req_Besoin_Net", "SELECT S.COMPOSANT, A.DESIGNATION, S.DATE_BESOIN, SUM(S.QTE) AS BESOIN_BRUT, ISNULL(ST.QUANTITE, 0) - A.STOCK_MINI AS STOCK FROM Stock_Detail_Plan S INNER JOIN ARTICLE A ON S.COMPOSANT = A.ARTICLE LEFT OUTER JOIN (SELECT ARTICLE, SUM(QUANTITE) AS QUANTITE FROM STOCK_MVT GROUP BY ARTICLE) ST ON ST.ARTICLE = A.ARTICLE WHERE S.COMPOSANT LIKE 'BTL%' GROUP BY S.COMPOSANT, A.DESIGNATION, S.DATE_BESOIN, ST.QUANTITE, A.STOCK_MINI ORDER BY S.COMPOSANT, S.DATE_BESOIN")
+        Try
+            Dim N As New Sequoia.C_Besoin_Net(P)
+            N.StartCalcul()
+            N.ShowDialog()
+        Finally
+            P.SetParameter("Gestion_Stock_Req_Besoin_Net", Nothing)
+        End Try
+        Same("BTL_A 2 |BTL_A 4 ", Rows("SELECT L.ARTICLE, L.QUANTITE_U_STOCK, L.LOCALISATION FROM ET_GLOBAL E INNER JOIN LG_GLOBALE L ON L.ET_GLOBAL = E.ET_GLOBAL WHERE E.TYPE = 'OF Prévisionnel' AND L.ARTICLE LIKE 'BTL%' ORDER BY 2"), "a stock order and an order for the shortfall")
+    End Sub
+
+    Public Sub NetNeedsShowTheErrorThatStopsThem()
+        P.SetParameter("Gestion_Stock_Req_Besoin_Net", "SELECT COMPOSANT, DESIGNATIO FROM Stock_Detail_Plan")
+        Try
+            Dim N As New Sequoia.C_Besoin_Net(P)
+            Same("Polymorphe 2.0", Answer(Sub()
+                                              N.StartCalcul()
+                                              N.ShowDialog()
+                                          End Sub))
+        Finally
+            P.SetParameter("Gestion_Stock_Req_Besoin_Net", Nothing)
+        End Try
     End Sub
 End Class
