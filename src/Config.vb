@@ -130,7 +130,7 @@ Public Class Config
                     Dg.Rows(i).Cells(1).ReadOnly = True
                 Else
                     Dg.Rows(i).Cells(0).ReadOnly = Dr("LIMITER_LISTE") And (Typ = "liste")
-                    Dg.Rows(i).Cells(0).ReadOnly = Dr("LIMITER_LISTE") And (Typ = "liste")
+                    Dg.Rows(i).Cells(1).ReadOnly = Dr("LIMITER_LISTE") And (Typ = "liste")
                 End If
             End If
         Next
@@ -139,7 +139,7 @@ Public Class Config
 			' Row 0 is always a group banner, so row 1 is the first question. The Try covers an
 			' empty grid.
 			Dg.Rows.Item(1).Cells(0).Selected = True
-			Dg_CellEnter(Dg, Nothing)
+			Dg_CellEnter(Dg, New DataGridViewCellEventArgs(0, 1))
 		Catch
 		End Try
     End Sub
@@ -176,15 +176,18 @@ Public Class Config
             ElseIf Rep = Windows.Forms.DialogResult.Ignore Then
                 ValueValidate(Dr, "")
             End If
+            PlcB.Dispose()
         End If
     End Sub
 
-	Private Sub ResolveDefaultValues(ByVal DrBase As DataRow)
+	Private Sub ResolveDefaultValues(ByVal DrBase As DataRow, Optional ByVal Level As Short = 1)
+		' Recursion stops at depth 32 so that defaults referring to each other cannot recurse
+		' forever.
+		If Level > 32 Then Exit Sub
 		Try
 			' Recomputes every default formula that references this variable, then recurses into
-			' each recomputed row. Defaults that reference each other in a cycle recurse without
-			' end. A failing formula stops the remaining rows, because the Try wraps the whole
-			' loop.
+			' each recomputed row. A failing formula stops the remaining rows, because the Try wraps
+			' the whole loop.
 			Dim Rows() As DataRow = _Dt.Select("DEFAUT LIKE '%{CF_" & DrBase("VARIABLE").replace("'", "''") & "}%'")
 			If Rows Is Nothing Then Exit Sub
 			For Each Row As DataRow In Rows
@@ -192,7 +195,7 @@ Public Class Config
 				PolymorpheRévolution.GlobalFunctions.CompileFunction(_Pold, ReplaceAccodance(Row("DEFAUT"), DrBase, Row), False, "Calcul", "/")
 				Row("VALEUR") = D
 				ApplyValue(Row)
-				ResolveDefaultValues(Row)
+				ResolveDefaultValues(Row, Level + 1)
 			Next
 		Catch
 		End Try
@@ -545,7 +548,9 @@ Public Class Config
 					Dim Value As Object = Dg.Item(Dg.CurrentCell.ColumnIndex, Dg.CurrentCell.RowIndex - 1).Value
 					' The row above may be a banner with no value.
 					If Value Is Nothing Then Exit Sub
-					Dg.CurrentCell.Value = Value
+					' The answer's own cell is left to ValueValidate, which does nothing when the cell
+					' already holds the value.
+					If Dg.CurrentCell.ColumnIndex <> 0 Then Dg.CurrentCell.Value = Value
 
 					If Dr("TYPE").ToString.ToLower = "choix" Then
                         ValueValidate(Dr, CStr(Not CBool(Isnull(Dr("VALEUR"), "False"))))
@@ -653,7 +658,7 @@ Public Class Config
                     End Try
                     _Dt.Rows.Add(DrR)
                     ' The description comes from ARTICLE only, without the SYS_LISTE fallback.
-                    Dim Values() As Object = {DrR("VALEUR"), _Pold.GetDataScalar("SELECT DESIGNATION FROM ARTICLE WHERE ARTICLE = '" & DrR("VALEUR").ToString.Replace("'", "''") & "'", False, False)}
+                    Dim Values() As Object = {DrR("VALEUR"), _Pold.GetDataScalar("SELECT DESIGNATION FROM ARTICLE WHERE ARTICLE = '" & DrR("VALEUR").ToString.Replace("'", "''") & "'", False, False), DrR("COMMENTAIRE")}
                     ' Inc places the children directly below the parent in query order. This keeps
                     ' every parent above its children, which the parent lookup in Test depends on.
                     Dg.Rows.Insert(Dg.CurrentCell.RowIndex + Inc, Values)

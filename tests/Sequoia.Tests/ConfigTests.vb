@@ -170,4 +170,30 @@ Public Class ConfigTests
             Close()
         End Try
     End Sub
+
+    Public Sub F3CopiesTheAnswerAboveIntoTheQuestion()
+        Open()
+        Try
+            Answer("TAILLE", "54")
+            C.Dg.CurrentCell = Row("USAGE").Cells(0)
+            GetType(Sequoia.Config).GetMethod("Dg_KeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(C, {C.Dg, New KeyEventArgs(Keys.F3)})
+            C.BtnOk.PerformClick()
+            Same("54", Saved("LG_GLOBALE_CONFIGURE", "LG_GLOBALE", Lg)("USAGE"))
+        Finally
+            Close()
+        End Try
+    End Sub
+
+    Public Sub DefaultsThatReferToEachOtherAreResolved()
+        P.ExecuteQuery("UPDATE ARTICLE_CONFIGURABLE SET DEFAUT = '{CF_NB_VITESSES}' WHERE ARTICLE = 'VELO_MESURE' AND VARIABLE = 'TAILLE';
+            UPDATE ARTICLE_CONFIGURABLE SET DEFAUT = '{CF_TAILLE}' WHERE ARTICLE = 'VELO_MESURE' AND VARIABLE = 'NB_VITESSES'")
+        Open()
+        Try
+            Answer("TAILLE", "18")
+            Same("18", Row("NB_VITESSES").Cells(0).Value)
+        Finally
+            P.ExecuteQuery("UPDATE ARTICLE_CONFIGURABLE SET DEFAUT = NULL WHERE ARTICLE = 'VELO_MESURE' AND VARIABLE IN ('TAILLE', 'NB_VITESSES')")
+            Close()
+        End Try
+    End Sub
 End Class
