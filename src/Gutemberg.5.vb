@@ -535,6 +535,7 @@ Partial Public Class Gutemberg
     End Sub
 
     Private Sub TSClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSClose.Click
+        If Tc.SelectedTab Is Nothing Then Exit Sub
         ' The viewer is taken to be the tab's first control.
         If Tc.SelectedTab.Controls.Count > 0 Then
             Dim Cr As CrystalReportViewer = Tc.SelectedTab.Controls(0)
