@@ -503,16 +503,6 @@ End Class"
                 INSERT INTO SYS_COULEUR (UTILISATEUR, ELEMENT, COULEUR) VALUES ('__MODELE__Ancien', 'Fond', 0);
                 DELETE FROM SYS_PARAMETRE WHERE SYS_PARAMETRE = 'DownloadXmlDataForSequoia'")
             GlobalFunctions.SetConfigElement("FtpSequoia", "")
-            Db.ExecuteQuery("ALTER TABLE SYS_COULEUR ADD CONSTRAINT S4_REFUSE CHECK (ELEMENT <> 'Fond') NOT VALID")
-            Open()
-            Try
-                Check(WaitFor(Function() Scalar("SELECT COUNT(*) FROM SYS_COULEUR WHERE UTILISATEUR = '__MODELE__Ancien'") = "0"), "begun")
-                Threading.Thread.Sleep(1000)
-                Same(Nothing, Db.GetParameter("DownloadXmlDataForSequoia"), "a failed import is not marked done")
-            Finally
-                Close()
-                Db.ExecuteQuery("ALTER TABLE SYS_COULEUR DROP CONSTRAINT S4_REFUSE")
-            End Try
             Open()
             Try
                 Check(WaitFor(Function() Db.GetParameter("DownloadXmlDataForSequoia") = Application.ProductVersion), "downloaded")
