@@ -30,7 +30,7 @@ Public Class BesoinTests
         Dim Watch As New Threading.Thread(Sub()
                                               For i = 1 To 300
                                                   Threading.Thread.Sleep(100)
-                                                  For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox")).ToList
+                                                  For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox") AndAlso X.Visible).ToList
                                                       Title = F.Text
                                                       F.BeginInvoke(Sub() F.Close())
                                                   Next
