@@ -23,7 +23,11 @@ Public Class BesoinTests
         B.ShowDialog()
     End Sub
 
-    ''' <summary>Runs Act and closes the first message box shown while it runs, within 30 s (on any thread); gives its title.</summary>
+    ''' <summary>
+    ''' Runs Act and closes the first message box shown while it runs, within 30 s (on any thread); gives its
+    ''' title. Mono may show a box asked for within a dialog once the dialog has returned: the events are
+    ''' then pumped, and such a box closed, for up to 3 s more and until no box is left open.
+    ''' </summary>
     Private Function Answer(Act As Action) As String
         Dim Title As String = Nothing
         Dim Done As Boolean = False
@@ -39,6 +43,15 @@ Public Class BesoinTests
                                           End Sub) With {.IsBackground = True}
         Watch.Start()
         Act()
+        Dim Late As Date = Now.AddSeconds(3), Last As Date = Now.AddSeconds(30)
+        While Now < Last AndAlso ((Title Is Nothing AndAlso Now < Late) OrElse Application.OpenForms.Cast(Of Form).Any(Function(X) X.GetType.Name.Contains("MessageBox")))
+            For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox") AndAlso X.Visible).ToList
+                If Title Is Nothing Then Title = F.Text
+                F.Close()
+            Next
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
         Done = True
         Return Title
     End Function
