@@ -1,4 +1,4 @@
-' Stand-in for the maker's PolyCalendar, a date prompt, written from its caller in src/Gutemberg.3.vb.
+' Stand-in for the maker's PolyCalendar, a date prompt, written from its caller in src/Gutemberg.LoadData.vb.
 Namespace PolymorpheRévolution
     Public Class PolyCalendar
         Inherits Form
