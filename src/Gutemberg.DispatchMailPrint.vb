@@ -213,7 +213,6 @@ Partial Public Class Gutemberg
             Dim Dr As DataRow
             Dim Dt As DataTable
             Dim I As Integer
-            Dim Guid As New Guid
             ' The tag keeps the substituted query, so later traces reuse the text with its values
             ' already filled in.
             Cr_Tag._TraceImprim = GlobalFunctions.ReplaceAccodance(_Pols.CurrentPolymorphe, Cr_Tag._TraceImprim)
@@ -246,7 +245,7 @@ Partial Public Class Gutemberg
         Dim i As Integer
         Try
             ' Per-report usage counter keyed "Stat_Cr:" plus the report name;
-            ' LoadTop5ReportParralel reads it. Any failure is ignored, so counting never blocks
+            ' LoadTop5ReportParallel reads it. Any failure is ignored, so counting never blocks
             ' showing a report.
             i = _Pold.GetConfig("Stat_Cr:" & ReportName)
             _Pold.SaveConfig("Stat_Cr:" & ReportName, i + 1)
@@ -260,7 +259,7 @@ Partial Public Class Gutemberg
     Public Sub LoadTop5Report()
     End Sub
 
-    Private Sub LoadTop5ReportParralel()
+    Private Sub LoadTop5ReportParallel()
         Dim Rp As CrystalDecisions.CrystalReports.Engine.ReportDocument
         Dim ReportName As String
         Dim LongName As String
@@ -448,7 +447,7 @@ Partial Public Class Gutemberg
     End Sub
 #Region "Menu Mail"
 
-    Private Sub BtnSendByMail_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSSendByMail.ButtonClick, Cmnu_Mail.Click
+    Private Sub TSSendByMail_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSSendByMail.ButtonClick, Cmnu_Mail.Click
         Dim Smtp As String
         Dim Cr As CrystalDecisions.Windows.Forms.CrystalReportViewer
         Dim Tg As Cr_Tag
@@ -625,7 +624,7 @@ Partial Public Class Gutemberg
         Cursor.Current = Cursors.Default
     End Sub
 
-    Private Sub TSModifiy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSModify.Click
+    Private Sub TSModify_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSModify.Click
         Dim Cr As CrystalDecisions.Windows.Forms.CrystalReportViewer
         Dim Cr_Tg As Cr_Tag
 

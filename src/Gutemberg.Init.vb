@@ -111,8 +111,7 @@ Partial Public Class Gutemberg
             ' group tree shown. Any failure here, such as a missing value or fewer than two parts,
             ' is swallowed and keeps the earlier values, so the zoom may already be set when the
             ' panel flag fails.
-            Dim Str As String = Pold.GetConfig("Gutemberg_Zoom")
-            Dim s() As String = Str.Split(";"c)
+            Dim s() As String = Pold.GetConfig("Gutemberg_Zoom").Split(";"c)
 
 
             _Zoom = CInt(s(0))

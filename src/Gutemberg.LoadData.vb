@@ -343,12 +343,11 @@ Partial Public Class Gutemberg
 
                 If ParamLink <> Nothing Then
                     Rep.Clear()
-                    Dim DefaultValue As String = ParamLink
                     ' ParamLink holds entries separated by "¥", each "name Ð value" with an
                     ' optional third "Ð" part that is not read here. For example, "Debut Ð
                     ' {QUESTION}¥Client Ð SELECT ID FROM CLIENT" gives two entries. An entry with
                     ' any other number of parts is skipped.
-                    Dim Defaults() = DefaultValue.Split("¥")
+                    Dim Defaults() = ParamLink.Split("¥")
                     For j = 0 To Defaults.Length - 1
                         Dim ptrdefault() As String = Defaults(j).Split("Ð")
                         If ptrdefault.Length = 2 Or ptrdefault.Length = 3 Then
@@ -492,41 +491,41 @@ Partial Public Class Gutemberg
                                 ' current values are applied unchanged.
                                 Select Case pField.DiscreteOrRangeKind
                                     Case CrystalDecisions.Shared.DiscreteOrRangeKind.DiscreteValue
-                                        Dim nvpvf As ParameterDiscreteValue
+                                        Dim Valeur As ParameterDiscreteValue
                                         ' Each "|" part becomes its own discrete value with quotes
                                         ' removed. A part that is a GUID is wrapped in braces,
                                         ' e.g. "A|3f2c...-..." adds "A" and "{3f2c...-...}".
                                         If TmpValue.ToString.Contains("|") Then
-                                            Dim nvptmpvlue() = TmpValue.ToString.Split("|")
-                                            For Each mt As String In nvptmpvlue
+                                            Dim Valeurs() = TmpValue.ToString.Split("|")
+                                            For Each mt As String In Valeurs
                                                 mt = mt.Replace("'", "")
-                                                nvpvf = New CrystalDecisions.Shared.ParameterDiscreteValue
+                                                Valeur = New CrystalDecisions.Shared.ParameterDiscreteValue
                                                 If IsGuid(mt) Then
                                                     mt = "{" & mt & "}"
                                                 End If
                                                 Try
-                                                    nvpvf.Value = mt
+                                                    Valeur.Value = mt
                                                 Catch
-                                                    nvpvf.Value = Isnull(mt, "")
+                                                    Valeur.Value = Isnull(mt, "")
                                                 End Try
-                                                Prompt.Add(nvpvf)
+                                                Prompt.Add(Valeur)
                                             Next
                                         Else
-                                            nvpvf = New CrystalDecisions.Shared.ParameterDiscreteValue
+                                            Valeur = New CrystalDecisions.Shared.ParameterDiscreteValue
                                             If IsGuid(TmpValue.ToString) Then
                                                 Try
-                                                    nvpvf.Value = "{" & TmpValue.ToString & "}"
+                                                    Valeur.Value = "{" & TmpValue.ToString & "}"
                                                 Catch
-                                                    nvpvf.Value = TmpValue.ToString
+                                                    Valeur.Value = TmpValue.ToString
                                                 End Try
-                                                Prompt.Add(nvpvf)
+                                                Prompt.Add(Valeur)
                                             Else
                                                 Try
-                                                    nvpvf.Value = TmpValue
+                                                    Valeur.Value = TmpValue
                                                 Catch
-                                                    nvpvf.Value = Isnull(TmpValue, "")
+                                                    Valeur.Value = Isnull(TmpValue, "")
                                                 End Try
-                                                Prompt.Add(nvpvf)
+                                                Prompt.Add(Valeur)
                                             End If
                                         End If
                                 End Select

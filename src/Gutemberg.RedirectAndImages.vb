@@ -222,10 +222,10 @@ Partial Public Class Gutemberg
                         RH = 0
                     End If
                     Dim rSource As String = Dt.Rows(I).Item(1).ToString.Substring(0, Dt.Rows(I).Item(1).ToString.LastIndexOf("\"))
-                    Dim rRow As String = Dt.Rows(I).Item(1).ToString.Substring(Dt.Rows(I).Item(1).ToString.LastIndexOf("\") + 1)
+                    Dim rPattern As String = Dt.Rows(I).Item(1).ToString.Substring(Dt.Rows(I).Item(1).ToString.LastIndexOf("\") + 1)
                     If Directory.Exists(rSource) Then
-                        For Each P As String In Directory.GetFiles(rSource, rRow)
-                            Im = ConvertImage(P, WI, HE, Rot, RV, RH)
+                        For Each Fichier As String In Directory.GetFiles(rSource, rPattern)
+                            Im = ConvertImage(Fichier, WI, HE, Rot, RV, RH)
                             N_R = DtImage.NewRow
                             N_R.Item("ID") = Dt.Rows(I).Item(0)
                             N_R.Item("UTILISATEUR") = _Pold.User
@@ -434,8 +434,7 @@ Partial Public Class Gutemberg
             BMS = New MemoryStream
 
             Try
-                Using Th As Image = B.GetThumbnailImage(CInt(IIf(Width <> B.Width, Width, B.Width)), _
-                                                   CInt(IIf(Height <> B.Height, Height, B.Height)), F, New System.IntPtr(0))
+                Using Th As Image = B.GetThumbnailImage(Width, Height, F, IntPtr.Zero)
                     C = New Bitmap(Th)
                 End Using
 
@@ -526,8 +525,7 @@ Partial Public Class Gutemberg
     Public Function Abort() As Boolean
 
 
-        ' Nothing converts to False for a Boolean, so the thumbnail is never cancelled.
-        Return Nothing
+        Return False
 
     End Function
 

@@ -27,7 +27,7 @@ Partial Public Class Gutemberg
             Filename = Application.StartupPath & "\" & Ctg._ExportPDFName
             ' Option Compare Text makes these Case labels case-insensitive, so "tscopyExcel" still
             ' matches "tscopyexcel".
-            Select Case CObj(sender.name).tolower
+            Select Case sender.name.tolower
                 Case "tscopy" : Filename &= ".pdf"
                 Case "tscopyExcel" : Filename &= ".xls"
                 Case "tscopyword" : Filename &= ".doc"
@@ -50,7 +50,7 @@ Partial Public Class Gutemberg
 
         Me.Cursor = Cursors.WaitCursor
         Try
-            Select Case CObj(sender.name).Tolower
+            Select Case sender.name.Tolower
                 ' Toolbar, context menu and copy items share one branch per format. A new copy
                 ' item also needs its extension in the Select above.
                 Case "tsexport", "cmnu_pdf", "tscopy"
@@ -107,7 +107,7 @@ Partial Public Class Gutemberg
             Tv = CrystalDecisions.Windows.Forms.ToolPanelViewType.None
         End If
         ' Saves the zoom and group-tree state right away instead of waiting for disposal.
-        Gutemberg2_Disposed(Me, Nothing)
+        Gutemberg_Disposed(Me, Nothing)
     End Sub
 
     Private Sub TSRefresh_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSRefresh.ButtonClick, Cmnu_Refresh.Click
@@ -171,13 +171,13 @@ Partial Public Class Gutemberg
     End Sub
 
     Private Sub TSFind_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TSFind.Click, CMnu_Search.Click
-        Dim Ts As String = InputBox("Texte à rechercher ?")
+        Dim Texte As String = InputBox("Texte à rechercher ?")
         ' InputBox returns "" on cancel, so nothing is searched.
-        If Ts = "" Then Exit Sub
+        If Texte = "" Then Exit Sub
 
         Dim Cr As CrystalReportViewer = GetActiveCr()
         If Cr Is Nothing Then Exit Sub
-        Cr.SearchForText(Ts)
+        Cr.SearchForText(Texte)
     End Sub
 
     Private Sub TSZoomL_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TSZoomL.Click, Cmnu_Width.Click
@@ -311,7 +311,7 @@ Partial Public Class Gutemberg
         RaiseEvent FunctionPerso(Cr, Sr)
     End Sub
 
-    Private Sub Gutemberg2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
+    Private Sub Gutemberg_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
         Dim Cr As CrystalReportViewer = GetActiveCr()
         If Cr Is Nothing Then Exit Sub
 
@@ -323,7 +323,7 @@ Partial Public Class Gutemberg
         _Pols.PolyMenu.LoadExternalToolStrip(New ToolStrip() {TS})
     End Sub
 
-    Private Sub Gutemberg2_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+    Private Sub Gutemberg_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         If _Pold Is Nothing Then Exit Sub
 
         ' Stored as "zoom;True" or "zoom;False", for example "110;True".
