@@ -1,12 +1,12 @@
 Public Class CB_2D
 
     Private Sub Btn_Genere_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Genere.Click
-        Dim [Lib] As New Gutemberg
+        Dim G As New Gutemberg
         ' Each click replaces the shown image, and releases the one it replaces.
         Dim Old As Image = PBox.Image
-        PBox.Image = [Lib].GetBarCode2D(Txt_CB.Text)
+        PBox.Image = G.GetBarCode2D(Txt_CB.Text)
         If Old IsNot Nothing Then Old.Dispose()
-        [Lib].Dispose()
+        G.Dispose()
     End Sub
 
     Private Sub BtnValider_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnValider.Click

@@ -7,7 +7,7 @@ Public Class Finalisation
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim Dlg As New FolderBrowserDialog
-        Dlg.Description = "Veuillez renseigner le dossier dans lequel vous souhaitez installer la base de données" & Chr(13) & Chr(10) & _
+        Dlg.Description = "Veuillez renseigner le dossier dans lequel vous souhaitez installer la base de données" & vbCrLf & _
             "ATTENTION : Vous ne devez pas choisir un dossier se trouvant dans Documents and Settings (Bureau, Mes Documents ...)"
         Dlg.RootFolder = Environment.SpecialFolder.MyComputer
         Dlg.ShowNewFolderButton = True
@@ -15,7 +15,7 @@ Public Class Finalisation
         ' unchanged.
         While Dlg.ShowDialog = Windows.Forms.DialogResult.OK
             If Dlg.SelectedPath.StartsWith(My.Computer.FileSystem.SpecialDirectories.MyDocuments.Substring(0, My.Computer.FileSystem.SpecialDirectories.MyDocuments.LastIndexOf("\"))) = True Then
-                MsgBox("Vous avez sélectionné un chemin se trouvant dans le dossier de l'utilisateur windows. Ceci n'est pas autorisé ici." & Chr(13) & Chr(10) & _
+                MsgBox("Vous avez sélectionné un chemin se trouvant dans le dossier de l'utilisateur windows. Ceci n'est pas autorisé ici." & vbCrLf & _
                     "Veuillez indiquer un autre chemin.")
             Else
                 'c'est le bon chemin
@@ -34,14 +34,14 @@ Public Class Finalisation
     End Sub
 
     Private Sub BtnStart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnStart.Click
-        Dim NomBase As String = AppDomain.CurrentDomain.GetData("DataDirectory")
+        Dim DossierBase As String = AppDomain.CurrentDomain.GetData("DataDirectory")
         'vérification du chemin de destination
         If IO.Directory.Exists(TxtPath.Text) = False Then IO.Directory.CreateDirectory(TxtPath.Text)
 
         ' In VB an unset DataDirectory compares equal to "", so both unset and empty go to the
         ' error branch.
-        If NomBase <> "" Then
-            Dim FInfoSource As New IO.FileInfo(NomBase & "\SEQUOIA_PR.MDF")
+        If DossierBase <> "" Then
+            Dim FInfoSource As New IO.FileInfo(DossierBase & "\SEQUOIA_PR.MDF")
             Dim FInfoDest As New IO.FileInfo(TxtPath.Text & "\SEQUOIA_PR.MDF")
             ' CopyTo with False never overwrites; an existing destination MDF sends the run to the
             ' error branch instead.
@@ -76,7 +76,7 @@ Public Class Finalisation
                 End Try
 
             Else
-                MsgBox("Problème de Recopie de Fichier" & Chr(13) & Chr(10) & _
+                MsgBox("Problème de Recopie de Fichier" & vbCrLf & _
                        "soit le fichier de destination existe déjà, soit le fichier d'origine n'a pas été télécharger correctement, l'application va se fermer")
                 Application.Exit()
             End If
@@ -114,7 +114,7 @@ Public Class Finalisation
                 If IO.Directory.Exists(CheminUnitaire) = False Then IO.Directory.CreateDirectory(CheminUnitaire)
                 Str = Str.Substring(Str.IndexOf("\") + 1)
             Loop
-            LoadFileInDB(Dr, "CONTENU", TxtPath.Text + "\" + Dr("FICHIER"))
+            LoadFileFromDB(Dr, "CONTENU", TxtPath.Text + "\" + Dr("FICHIER"))
         Next
         MySQLC.CommandText = "UPDATE SYS_PARAMETRE SET VALEUR = @Valeur WHERE SYS_PARAMETRE = 'chemin_Etat'"
         MySQLC.Parameters.AddWithValue("@Valeur", TxtPath.Text & "\Etats")
@@ -149,12 +149,11 @@ Public Class Finalisation
     ''' Bytes go straight to the base stream, so the file holds the column content unchanged; an
     ''' existing file is replaced.
     ''' </summary>
-    Private Function LoadFileInDB(ByVal Dr As DataRow, ByVal FieldName As String, ByVal Filename As String) As Boolean
+    Private Function LoadFileFromDB(ByVal Dr As DataRow, ByVal FieldName As String, ByVal Filename As String) As Boolean
         ' Prepare a file stream to write the file taken from the database
         Dim fsOutPut As New System.IO.StreamWriter(Filename)
         Dim cBytes() As Byte = Dr(FieldName)
-        Dim dw As New IO.BinaryWriter(fsOutPut.BaseStream)
-        dw.BaseStream.Write(cBytes, 0, cBytes.Length)
+        fsOutPut.BaseStream.Write(cBytes, 0, cBytes.Length)
         fsOutPut.Flush()
         ' Make sure it is closed properly, in case of further queries/load
         fsOutPut.Close()

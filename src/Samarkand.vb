@@ -268,11 +268,11 @@ Public Class Samarkand
 
     Private Sub P_PolymorpheBeforeValueValidate(P As PolyGrid, ByRef NewValue As Object) Handles P.PolymorpheBeforeValueValidate
         If P.Pol Is Nothing Then Exit Sub
-        ExecutePersoDLL(P.CurrentDt.TableName.ToString.ToUpper & "_" & P.CurrentCell.FieldNameWithoutAccodance.ToString.ToUpper, NewValue, "BeforeFieldValidating", P.CurrentDr)
+        ExecutePersoDLL(P.CurrentDt.TableName.ToUpper & "_" & P.CurrentCell.FieldNameWithoutAccodance.ToUpper, NewValue, "BeforeFieldValidating", P.CurrentDr)
         If P.Pol.DontSaveNewValue Then Return
 
         If P.CurrentDt.TableName.ToUpper = "NOMENCLATURE" Then
-            If P.CurrentCell.FieldNameWithoutAccodance.ToString.ToUpper = "COMPOSANT" Then
+            If P.CurrentCell.FieldNameWithoutAccodance.ToUpper = "COMPOSANT" Then
                 If P.CurrentDr.Table.Columns.Contains("__ArboView") Then
                     P.CurrentDr.Item("COMPOSANT") = NewValue
                     If Isnull(P.CurrentDr.Item("ARTICLE"), "") = "" Then P.CurrentDr.Item("ARTICLE") = P.Pol.ParentPolymorphe.CurrentDr.Item(P.Pol.Link.Split("¶")(0))
@@ -321,7 +321,7 @@ Public Class Samarkand
 
     Private Sub P_PolymorpheValueValidate(P As PolyGrid, NewValue As Object) Handles P.PolymorpheValueValidate
         If P.Pol Is Nothing Then Exit Sub
-        ExecutePersoDLL(P.CurrentDt.TableName.ToString.ToUpper & "_" & P.CurrentCell.FieldNameWithoutAccodance.ToString.ToUpper, NewValue, "FieldValidating", P.CurrentDr)
+        ExecutePersoDLL(P.CurrentDt.TableName.ToUpper & "_" & P.CurrentCell.FieldNameWithoutAccodance.ToUpper, NewValue, "FieldValidating", P.CurrentDr)
     End Sub
 
     Private Sub P_PolymorpheBeforeDeletedDataRow(P As Polymorphe3.PolyGrid) Handles P.PolymorpheBeforeDeletedDataRow
@@ -485,8 +485,7 @@ Public Class Samarkand
     Private Sub P_ExecPersoFunction(Name As String) Handles P.ExecPersoFunction
         If Name = "" Then Exit Sub
         Dim X As Object = Nothing
-        Dim F = P.CurrentDatarow
-        ExecutePersoDLL(Name, X, "Action", F)
+        ExecutePersoDLL(Name, X, "Action", P.CurrentDatarow)
     End Sub
 
 
@@ -605,7 +604,7 @@ Public Class Samarkand
                     PKValue &= dr(Dc.ColumnName).ToString & ";"
                 Next
                 Dim w As String = GlobalFunctions.Pold.GetPrimaryWhere(dr)
-                If Isnull(GlobalFunctions.Pold.GetDataScalar("SELECT '" & PKValue.Replace("'", "''") & "' FROM " & dtp.TableName & w), "").ToString.ToLower = PKValue.ToString.ToLower Then
+                If Isnull(GlobalFunctions.Pold.GetDataScalar("SELECT '" & PKValue.Replace("'", "''") & "' FROM " & dtp.TableName & w), "").ToString.ToLower = PKValue.ToLower Then
                     dr.AcceptChanges()
                     GlobalFunctions.Pold.SaveDatarow(dr, False, 0, "*")
                 Else
@@ -618,14 +617,14 @@ Public Class Samarkand
     End Sub
 
     Friend WithEvents Bg_Infocob As System.ComponentModel.BackgroundWorker
-    Private Const Par1 = "Infocob: Fichier Echange Infocob Sequoia"
+    Private Const ParFichierInfocob = "Infocob: Fichier Echange Infocob Sequoia"
     Friend WithEvents Tps_Infocob As Timer
     Private _Filename_Infocob As String
 
     Private Sub Tps_Infocob_Tick(sender As Object, e As EventArgs) Handles Tps_Infocob.Tick
         Tps_Infocob.Stop()
         If _Filename_Infocob = "" Then
-            _Filename_Infocob = GlobalFunctions.Pold.GetParameter(Par1, "Mes Documents\Transfert Infocob Sequoia.txt")
+            _Filename_Infocob = GlobalFunctions.Pold.GetParameter(ParFichierInfocob, "Mes Documents\Transfert Infocob Sequoia.txt")
             _Filename_Infocob = RegularExpressions.Regex.Replace(_Filename_Infocob, "(?i)m(es|y) documents", My.Computer.FileSystem.SpecialDirectories.MyDocuments)
         End If
         If File.Exists(_Filename_Infocob) Then
@@ -696,7 +695,7 @@ Public Class Samarkand
         Tps_Infocob.Start()
     End Sub
 
-    Private Sub DeskTopActivaded(sender As Object, e As EventArgs) Handles Me.Activated
+    Private Sub DeskTopActivated(sender As Object, e As EventArgs) Handles Me.Activated
         If sender.Controls(0) IsNot Nothing Then
             GlobalFunctions.Pols = CType(sender.controls(0), Polymorphes)
         End If
@@ -713,7 +712,7 @@ Public Class Samarkand
             D.Left = Screen.AllScreens(0).Bounds.Width + 10
         End If
         D.WindowState = FormWindowState.Maximized
-        AddHandler D.Activated, AddressOf DeskTopActivaded
+        AddHandler D.Activated, AddressOf DeskTopActivated
         GlobalPolymorphe.LPols.Add(P)
     End Sub
 
