@@ -31,7 +31,7 @@ Public Class C_Besoin_Graphique
     Private _AfficheMsg As Boolean
     Private FormuleBase As String
     Private FormuleIsReady As Boolean
-    Private DebugIsActvate As Boolean
+    Private DebugIsActivated As Boolean
     Private _SafetyVariable As Boolean = True
     Friend WithEvents Bg As System.ComponentModel.BackgroundWorker
     Public Sub New(ByVal ConnectionString As String, ByVal StatusInformation As ToolStripStatusLabel, ByVal StatusProgression As ToolStripProgressBar)
@@ -113,8 +113,8 @@ Public Class C_Besoin_Graphique
         FormuleIsReady = _Pold.GetDataScalar("SELECT COUNT(*) FROM FORMULE") > 0
         ' Debug logging needs Shift held at the time of the call and a readable SYS_DEBUG_BESOIN
         ' table. The user's previous debug rows are then cleared.
-        DebugIsActvate = My.Computer.Keyboard.ShiftKeyDown And (_Pold.GetDataQuery("SELECT COUNT(*) FROM SYS_DEBUG_BESOIN", , False, False, True) IsNot Nothing)
-        If DebugIsActvate Then _Pold.ExecuteQuery("DELETE SYS_DEBUG_BESOIN WHERE UTILISATEUR = USER_NAME()")
+        DebugIsActivated = My.Computer.Keyboard.ShiftKeyDown And (_Pold.GetDataQuery("SELECT COUNT(*) FROM SYS_DEBUG_BESOIN", , False, False, True) IsNot Nothing)
+        If DebugIsActivated Then _Pold.ExecuteQuery("DELETE SYS_DEBUG_BESOIN WHERE UTILISATEUR = USER_NAME()")
     End Sub
     ''' <summary>
     ''' dt must contain an ET_GLOBAL column; each header it lists is calculated in turn on the
@@ -198,7 +198,7 @@ Public Class C_Besoin_Graphique
             ' TYPE <> 'Système' is required: the system header is created with BLOQUE = 1 and
             ' would otherwise always be refused.
             If _Pold.GetDataScalar("SELECT ISNULL(BLOQUE,0) FROM ET_GLOBAL WHERE ET_GLOBAL='" & _Et_Global.ToString & "' AND TYPE <> 'Système'") Then
-                GlobalFunctions.PolyMessage("Calcul Impossible, En-tête en cours d'utilisation ou bloquée", "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, 64, Windows.Forms.MessageBoxDefaultButton.Button1)
+                GlobalFunctions.PolyMessage("Calcul Impossible, En-tête en cours d'utilisation ou bloquée", "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
                 Return
             End If
             Bg.ReportProgress(0, "2Initialisation du Calcul des besoins " & Now.ToString("HH:mm"))
@@ -250,7 +250,7 @@ Public Class C_Besoin_Graphique
             ' Example: 135 seconds shows as "2 Min. 15 Sec.".
             Bg.ReportProgress(100, "2Calcul des besoins terminé -Début : " & Start.ToString("HH:mm") & "-Fin : " & Now.ToString("HH:mm") & "-Durée : " & Math.Floor(CDec(SecTotal / 60)).ToString & " Min. " & CInt(SecTotal - (Math.Floor(CDec(SecTotal / 60)) * 60)).ToString & " Sec.")
         Catch ex As Exception
-            GlobalFunctions.PolyMessage(ex.Message, "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, 64, Windows.Forms.MessageBoxDefaultButton.Button1)
+            GlobalFunctions.PolyMessage(ex.Message, "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
             ' The header blocked for this calculation is released, or every later calculation on
             ' it would be refused.
             _Pold.GetDataQuery("UPDATE ET_GLOBAL SET BLOQUE=0 WHERE ET_GLOBAL=@p0", , , , , , {_Et_Global})
@@ -622,15 +622,15 @@ Public Class C_Besoin_Graphique
         Dim Rs As String
         Dim r As New System.Text.RegularExpressions.Regex("\{[^}]+\}")
         Dim m As System.Text.RegularExpressions.MatchCollection = r.Matches(Formule)
-        Dim Test As New ArrayList
+        Dim Jetons_Traités As New ArrayList
         Dim a_substituer As Boolean
         Dim Autre_que_Var As Boolean = True
         For i = 0 To m.Count - 1
-            ' Tokens are trimmed and upper-cased, and each distinct token is resolved once; Test
+            ' Tokens are trimmed and upper-cased, and each distinct token is resolved once; Jetons_Traités
             ' records the ones already handled. Configured variables carry the CF_ prefix, so a
             ' formula must write them as {CF_NAME}.
             Rs = m(i).ToString.Replace("{", Nothing).Replace("}", Nothing).Trim.ToUpper
-            If Test.IndexOf(Rs) = -1 Then
+            If Jetons_Traités.IndexOf(Rs) = -1 Then
                 a_substituer = True
                 Autre_que_Var = True
                 ' Lookup order: an order line column ({LG_GLOBALE.COL}), then a configured
@@ -697,7 +697,7 @@ Public Class C_Besoin_Graphique
                         End If
                     End If
                 End If
-                Test.Add(Rs)
+                Jetons_Traités.Add(Rs)
             End If
         Next
         Dim msg As String = Nothing
@@ -713,7 +713,7 @@ Public Class C_Besoin_Graphique
             Retour = GlobalFunctions.CompileFunction(_Pold, Formule, , nom, msg)
         End If
         Resultat = CStr(Retour)
-        If DebugIsActvate Then
+        If DebugIsActivated Then
             Try
                 _Pold.ExecuteQuery("INSERT SYS_DEBUG_BESOIN(BESOIN, ARTICLE, COMPOSANT, CHAMP, FORMULE, AVANT_TRAITEMENT, RESULTAT) " & _
                                     "SELECT '" & Dr.Item("BESOIN").ToString & "','" + Dr.Item("ARTICLE").ToString.Replace("'", "''") + "','" + Dr.Item("COMPOSANT").ToString.Replace("'", "''") + "','" + Field + "','" + FormuleBase.Replace("'", "''") + "','" + Calcul.Replace("'", "''") + "','" + _Pold.IsNull(Resultat, "").Replace("'", "''") + "'")
@@ -769,16 +769,15 @@ Public Class C_Besoin_Graphique
     End Function
     Public Function Nom_Fonction(ByVal Fonction As String) As String
         Dim Ch_Public_Function As String = "Public Function "
-        Dim Ch_Numero1 As String = "()"
+        Dim Ch_Parenthèses As String = "()"
         Dim Deb As Integer = Fonction.LastIndexOf(Ch_Public_Function)
-        Dim Fin As Integer = Fonction.IndexOf(Ch_Numero1, Deb + 1)
+        Dim Fin As Integer = Fonction.IndexOf(Ch_Parenthèses, Deb + 1)
         If Deb = -1 Then
             Return Nothing
         ElseIf Fin = -1 Then
             Return Nothing
         Else
-            ' 16 is the length of "Public Function ", so the name starts just after it.
-            Return Fonction.Substring(Deb + 16, Fin - Deb - 16)
+            Return Fonction.Substring(Deb + Ch_Public_Function.Length, Fin - Deb - Ch_Public_Function.Length)
         End If
     End Function
     Private Sub Bg_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles Bg.ProgressChanged

@@ -76,18 +76,16 @@ Public Class C_Besoin_Net
         Cursor.Current = Cursors.WaitCursor
 
         'Suppression des OFs prévisionnels précédemments calculés
-        Dim selectstr As String = "DELETE ET_GLOBAL WHERE TYPE = 'OF Prévisionnel' AND CREATEUR = USER_NAME()"
         ' Only the current user's earlier forecast orders are removed, so other users' simulations
         ' stay intact.
-        _Pold.ExecuteQuery(selectstr, False, 0)
+        _Pold.ExecuteQuery("DELETE ET_GLOBAL WHERE TYPE = 'OF Prévisionnel' AND CREATEUR = USER_NAME()", False, 0)
 
         'Vérification de la présence du type de flux OF Prévisionnel
         Try
             ' The flow type is inserted only when missing. Any failure is ignored and the
             ' calculation goes on.
-            selectstr = "INSERT FLUX_TYPE (FLUX_TYPE, COMMENTAIRE, INFLUENCE_STOCK, INFLUENCE_RESERVATION, CALCUL_BESOIN, COMPTEUR, LONGUEUR_COMPTEUR) " &
-                            "SELECT 'OF Prévisionnel', 'Utilisé pour le calcul des besoins net : simulation d''OF', 0, 1, 1, 'OFP', 5 WHERE NOT EXISTS (SELECT * FROM FLUX_TYPE WHERE FLUX_TYPE= 'OF Prévisionnel')"
-            _Pold.ExecuteQuery(selectstr, False, 0)
+            _Pold.ExecuteQuery("INSERT FLUX_TYPE (FLUX_TYPE, COMMENTAIRE, INFLUENCE_STOCK, INFLUENCE_RESERVATION, CALCUL_BESOIN, COMPTEUR, LONGUEUR_COMPTEUR) " &
+                            "SELECT 'OF Prévisionnel', 'Utilisé pour le calcul des besoins net : simulation d''OF', 0, 1, 1, 'OFP', 5 WHERE NOT EXISTS (SELECT * FROM FLUX_TYPE WHERE FLUX_TYPE= 'OF Prévisionnel')", False, 0)
         Catch ex As Exception
         End Try
 
@@ -187,7 +185,7 @@ Public Class C_Besoin_Net
             If Count_Bb > 0 Then
 
                 'Calcul de besoin graphique
-                Bf_BN = New C_Besoin_Graphique(CStr(_Pold.ConnnectionString), Nothing, Nothing)
+                Bf_BN = New C_Besoin_Graphique(_Pold.ConnnectionString, Nothing, Nothing)
                 ' Orders with no DATE_CALCUL_BESOIN are the ones not yet exploded.
                 Tb_Besoins = _Pold.GetDataQuery("SELECT ET_GLOBAL FROM ET_GLOBAL WHERE TYPE = 'OF Prévisionnel' AND DATE_CALCUL_BESOIN IS NULL AND CREATEUR = USER_NAME()", Nothing, False, False, True)
                 If Tb_Besoins IsNot Nothing Then
@@ -244,13 +242,13 @@ Public Class C_Besoin_Net
         ' Cleared before Close, or FormClosing would cancel it.
         _En_cours = False
         ' An error that stopped the calculation is shown, as the forecast orders made so far stay.
-        If e.Error IsNot Nothing Then PolymorpheRévolution.GlobalFunctions.PolyMessage(e.Error.Message, "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, 64, Windows.Forms.MessageBoxDefaultButton.Button1)
+        If e.Error IsNot Nothing Then PolymorpheRévolution.GlobalFunctions.PolyMessage(e.Error.Message, "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Information, Windows.Forms.MessageBoxDefaultButton.Button1)
         Me.Close()
 
 
     End Sub
 
-    Private Sub C_Besoin_Graphique_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub C_Besoin_Net_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         e.Cancel = _En_cours
     End Sub
     Private Sub Bg_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles Bg.ProgressChanged

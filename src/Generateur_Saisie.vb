@@ -84,12 +84,12 @@ Public Class Generateur_Saisie
     End Sub
 
     Private Sub Generateur_Saisie_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Dim PosFom As String = _Pold.GetConfig("Générateur de saisie")
-        If PosFom <> "" Then
+        Dim PosForm As String = _Pold.GetConfig("Générateur de saisie")
+        If PosForm <> "" Then
             Try
-                Dim TPosFom() As String = PosFom.Split(",")
+                Dim TPosForm() As String = PosForm.Split(",")
                 ' Only left and top are restored. A malformed saved value is ignored.
-                Me.SetBounds(CInt(TPosFom(0)), CInt(TPosFom(1)), Me.Width, Me.Height)
+                Me.SetBounds(CInt(TPosForm(0)), CInt(TPosForm(1)), Me.Width, Me.Height)
             Catch
             End Try
         End If

@@ -15,7 +15,7 @@ Public Class Gestion_Stock
 
         Dim CSV As String = _Pold.GetConfig("Gestion_Stock:Parametres Selection")
         If CSV <> "" Then
-            Dim S() As String = CSV.Split(CChar(","))
+            Dim S() As String = CSV.Split(","c)
             ' Only eight fields are required. S(8) and S(9) are read inside Try blocks, so a
             ' string that lacks them leaves the localisation and net-requirements controls
             ' unchanged.
