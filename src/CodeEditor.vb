@@ -176,9 +176,9 @@ Public Class CodeEditor
     Private Sub ScrutClass(ByVal T As Type, ByVal N As TreeNode)
         Dim TT() As MethodInfo = T.GetMethods()
         Dim NewNode As TreeNode
-        Dim lstS As String = ""
+        Dim PreviousName As String = ""
         For Each M As MethodInfo In TT
-            If lstS <> M.Name And M.IsPublic = True Then
+            If PreviousName <> M.Name And M.IsPublic = True Then
                 NewNode = N.Nodes.Add(M.Name)
                 NewNode.ImageIndex = N.ImageIndex
                 NewNode.SelectedImageIndex = N.SelectedImageIndex
@@ -186,7 +186,7 @@ Public Class CodeEditor
                 ' inserts.
                 NewNode.Tag = M
             End If
-            lstS = M.Name
+            PreviousName = M.Name
         Next
     End Sub
     ''' <summary>
@@ -251,15 +251,15 @@ Public Class CodeEditor
                 Dim M As MethodInfo = CType(TRV.SelectedNode.Tag, MethodInfo)
                 ' Builds a call skeleton from parameter names. Math.Max gives "Max(val1,val2)",
                 ' and a method with no parameters gives "Name()".
-                Dim lstS As String = M.Name & "("
+                Dim CallText As String = M.Name & "("
                 For Each pi As ParameterInfo In M.GetParameters
-                    lstS &= pi.Name & ","
+                    CallText &= pi.Name & ","
                 Next
                 ' The string always ends in "(" or ",", so only a trailing comma is trimmed and
                 ' the parenthesis is never removed.
-                If lstS.Substring(lstS.Length - 1) = "," Then lstS = lstS.Substring(0, lstS.Length - 1)
-                lstS &= ")"
-                RTB.SelectedText = lstS
+                If CallText.Substring(CallText.Length - 1) = "," Then CallText = CallText.Substring(0, CallText.Length - 1)
+                CallText &= ")"
+                RTB.SelectedText = CallText
             Else
                 RTB.SelectedText = TRV.SelectedNode.Text
             End If

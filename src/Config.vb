@@ -13,8 +13,8 @@ Public Class Config
     Friend _GroupeColor2 As Color = Color.White
     Friend _GroupeColor1Selected As Color = Color.GreenYellow
 	Friend _GroupeColor2Selected As Color = Color.White
-	Friend _DetailGolor1 As Color = Color.Gray
-    Friend _DetailGolor2 As Color = Color.White
+	Friend _DetailColor1 As Color = Color.Gray
+    Friend _DetailColor2 As Color = Color.White
     Private _LowDebit As Boolean
 
 	Public Sub New(ByVal ConnectionString As String, ByVal Pols As PolymorpheRévolution.Polymorphes)
@@ -55,7 +55,7 @@ Public Class Config
 		_B = B
         ' An empty requirement Guid means an order line. The result picks both the _CONFIGURE
         ' table and its key column.
-        Dim Bd As String = IIf(_B.ToString = "00000000-0000-0000-0000-000000000000", "LG_GLOBALE", "BESOIN")
+        Dim Bd As String = IIf(_B = Guid.Empty, "LG_GLOBALE", "BESOIN")
         Dim Err As Boolean = False
         ' When the hook reports Err, nothing is loaded.
         Samarkand.ExecutePersoDLL("__LoadData", Nothing, Nothing, Nothing, Err, Me)
@@ -191,9 +191,8 @@ Public Class Config
 			Dim Rows() As DataRow = _Dt.Select("DEFAUT LIKE '%{CF_" & DrBase("VARIABLE").replace("'", "''") & "}%'")
 			If Rows Is Nothing Then Exit Sub
 			For Each Row As DataRow In Rows
-				Dim D As Object = _
+				Row("VALEUR") = _
 				PolymorpheRévolution.GlobalFunctions.CompileFunction(_Pold, ReplaceAccodance(Row("DEFAUT"), DrBase, Row), False, "Calcul", "/")
-				Row("VALEUR") = D
 				ApplyValue(Row)
 				ResolveDefaultValues(Row, Level + 1)
 			Next
@@ -267,7 +266,7 @@ Public Class Config
         Dim Result As String
         Dim DrR, DrP As DataRow
         Dim Value As Boolean
-        Dim MagicBoolean As Boolean = True
+        Dim OkEnabled As Boolean = True
         For X As Integer = 0 To Dg.Rows.Count - 1
             Result = "True"
             If Dg.Rows(X).Tag.GetType Is GetType(DataRow) Then
@@ -279,7 +278,7 @@ Public Class Config
                         If Result = "1" Or Result.ToLower = "true" Then
                             Result = ""
                         Else
-                            MagicBoolean = False
+                            OkEnabled = False
                         End If
                     Catch
                     End Try
@@ -322,10 +321,10 @@ Public Class Config
                 End If
                 ' A mandatory question blocks validation only while it is visible and empty.
                 ' Hidden mandatory questions do not count.
-                If Isnull(DrR("OBLIGATOIRE"), False) And (Isnull(DrR("VALEUR"), "") = "") And Dg.Rows(X).Visible Then MagicBoolean = False
+                If Isnull(DrR("OBLIGATOIRE"), False) And (Isnull(DrR("VALEUR"), "") = "") And Dg.Rows(X).Visible Then OkEnabled = False
             End If
         Next
-        BtnOk.Enabled = MagicBoolean
+        BtnOk.Enabled = OkEnabled
     End Sub
 
     Private Sub Dg_CellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles Dg.CellClick
@@ -356,7 +355,7 @@ Public Class Config
             If Not Isnull(Dg.Rows(e.RowIndex).Cells(0).Tag, "") = "" Then
                 TxtHelp.SelectionColor = Color.Red
                 If Dg.Rows(e.RowIndex).Cells(0).Tag.ToString.ToLower = "false" Or Dg.Rows(e.RowIndex).Cells(0).Tag = "0" Then
-                    TxtHelp.AppendText(Chr(10) & Isnull(Dr("MESSAGE_TEST"), "Pas de commentaire sur la nature de l'erreur suivant Test."))
+                    TxtHelp.AppendText(vbLf & Isnull(Dr("MESSAGE_TEST"), "Pas de commentaire sur la nature de l'erreur suivant Test."))
                 Else
                     TxtHelp.AppendText(vbLf & "Erreur dans votre formule de Test : " & vbLf & Dr("TEST") & vbLf & Dg.Rows(e.RowIndex).Cells(0).Tag)
                 End If
@@ -440,9 +439,9 @@ Public Class Config
 					If Dg.CurrentCell.RowIndex = e.RowIndex Then
 						c = _GroupeColor1Selected
 					Else
-						c = _DetailGolor1
+						c = _DetailColor1
 					End If
-					L1 = New Drawing2D.LinearGradientBrush(Rct, c, _DetailGolor2, Drawing2D.LinearGradientMode.Horizontal)
+					L1 = New Drawing2D.LinearGradientBrush(Rct, c, _DetailColor2, Drawing2D.LinearGradientMode.Horizontal)
 					Gr.FillRectangle(L1, Rct)
 				End If
 				Dim SzT As SizeF = Gr.MeasureString(Text, Fnt)
@@ -488,11 +487,11 @@ Public Class Config
         If e.RowIndex < 0 Then Exit Sub
         Dim Tag As Object = Dg.Rows(e.RowIndex).Tag
         If Tag Is Nothing Then Exit Sub
-        Dim CDr As Rectangle = Dg.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
+        Dim CellRect As Rectangle = Dg.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
         If Tag.GetType.ToString = "System.String" Then
             ' Only the IconWidth-wide zone at the right edge toggles a group. Holding Ctrl carries
             ' the new state through all following groups.
-            If e.ColumnIndex >= 1 And e.X >= CDr.Width - IconWidth Then
+            If e.ColumnIndex >= 1 And e.X >= CellRect.Width - IconWidth Then
                 Dim State As String
                 If Tag.ToString.Substring(0, 1) = "+" Then
                     State = "-"
@@ -508,7 +507,7 @@ Public Class Config
                             Exit For
                         End If
                     Else
-                        Dg.Rows(I).Visible = IIf(State = "+", True, False)
+                        Dg.Rows(I).Visible = State = "+"
                     End If
                 Next
                 Dg.Rows(e.RowIndex).Tag = State & Tag.ToString.Substring(1)

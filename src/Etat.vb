@@ -214,25 +214,23 @@ Public Class Etat
                 ' The value packs the whole grid as rows separated by "¥", each row being
                 ' parameter, value and dispatch flag separated by "Ð". For example, "DateÐSELECT
                 ' 1ÐTrue¥ClientÐ12ÐFalse¥" gives two rows. The trailing "¥" leaves an empty last
-                ' piece, which the Val <> "" test skips.
+                ' piece, which the Ligne <> "" test skips.
                 Case "ParamLink"
                     Try
                         Me.dg.Rows.Clear()
-                        Dim Val As String = Dr("VALEUR")
-                        Dim ValSplited0() As String = Val.Split("¥"c)
-                        Dim Row As DataGridViewRow
-                        Dim ValSplited() As String
-                        For Each Val In ValSplited0
-                            If Val <> "" Then
-                                ValSplited = Val.Split("Ð"c)
-                                Row = New DataGridViewRow()
-                                Me.dg.Rows.Add(Row)
-                                Me.dg(0, Me.dg.Rows.Count - 1).Value = ValSplited(0)
-                                Me.dg(1, Me.dg.Rows.Count - 1).Value = ValSplited(1)
+                        Dim Ligne As String = Dr("VALEUR")
+                        Dim Lignes() As String = Ligne.Split("¥"c)
+                        Dim Champs() As String
+                        For Each Ligne In Lignes
+                            If Ligne <> "" Then
+                                Champs = Ligne.Split("Ð"c)
+                                Me.dg.Rows.Add(New DataGridViewRow())
+                                Me.dg(0, Me.dg.Rows.Count - 1).Value = Champs(0)
+                                Me.dg(1, Me.dg.Rows.Count - 1).Value = Champs(1)
                                 ' A row with only two fields has no third piece, so its Disp
                                 ' checkbox is left unset instead of failing the load.
                                 Try
-                                    Me.dg(2, Me.dg.Rows.Count - 1).Value = ValSplited(2)
+                                    Me.dg(2, Me.dg.Rows.Count - 1).Value = Champs(2)
                                 Catch
                                 End Try
                             End If
@@ -359,15 +357,15 @@ Public Class Etat
         ' gives "DateÐSELECT 1ÐTrue¥".
         Dr = Me.dg.Tag
         If Dr Is Nothing Then Dr = Me.AddParameters("ParamLink")
-        Dim Val As String = Nothing
+        Dim Valeur As String = Nothing
         For i As Integer = 0 To Me.dg.Rows.Count - 1
-            Val += Me.dg(0, i).Value + "Ð"
-            Val += Me.dg(1, i).Value + "Ð"
+            Valeur += Me.dg(0, i).Value + "Ð"
+            Valeur += Me.dg(1, i).Value + "Ð"
             ' An unset Disp cell is written as False, so every saved row always has three fields.
-            Val += GlobalFunctions.Isnull(Me.dg(2, i).Value, False).ToString() + "¥"
+            Valeur += GlobalFunctions.Isnull(Me.dg(2, i).Value, False).ToString() + "¥"
         Next
-        ' If the grid has no rows, Val stays Nothing and the stored VALEUR is emptied.
-        Dr("VALEUR") = GlobalFunctions.Isnull(Val, "")
+        ' If the grid has no rows, Valeur stays Nothing and the stored VALEUR is emptied.
+        Dr("VALEUR") = GlobalFunctions.Isnull(Valeur, "")
         Me._Pold.SaveDatarow(Dr, False, 0, "")
     End Sub
 
@@ -450,7 +448,7 @@ Public Class Etat
         Cursor.Current = Cursors.Default
     End Sub
 
-    Private Sub Cb_PrintChoice_Enter(sender As Object, e As EventArgs) Handles Cb_PrintName.Enter
+    Private Sub Cb_PrintName_Enter(sender As Object, e As EventArgs) Handles Cb_PrintName.Enter
         ' The list is refilled each time the box gets focus, so it shows the printers installed at
         ' that moment. Text can also hold a query typed or set through Label10.
         Me.Cb_PrintName.Items.Clear()
@@ -483,18 +481,18 @@ Public Class Etat
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim [Of] As New OpenFileDialog
-        [Of].InitialDirectory = GetFilename(Nothing)
-        [Of].Filter = "Crystal Reports|*.rpt"
-        If [Of].ShowDialog = DialogResult.OK Then
+        Dim Ofd As New OpenFileDialog
+        Ofd.InitialDirectory = GetFilename(Nothing)
+        Ofd.Filter = "Crystal Reports|*.rpt"
+        If Ofd.ShowDialog = DialogResult.OK Then
             ' The stored name is lowercased, and the folder from GetFilename(Nothing) plus the
             ' separator is removed, so a report in that folder is saved as a relative name. A file
             ' elsewhere keeps its full path.
-            Me.TxtFileName.Text = [Of].FileName.ToLower.Replace(GetFilename(Nothing).ToLower & IO.Path.DirectorySeparatorChar, "")
+            Me.TxtFileName.Text = Ofd.FileName.ToLower.Replace(GetFilename(Nothing).ToLower & IO.Path.DirectorySeparatorChar, "")
             Me.LoadReportParam()
         End If
-        [Of].Dispose()
-        [Of] = Nothing
+        Ofd.Dispose()
+        Ofd = Nothing
     End Sub
 
     Private Sub BtnRefresh_Click(sender As Object, e As EventArgs) Handles BtnRefresh.Click
