@@ -192,7 +192,7 @@ Public Class C_Besoin_Graphique
             Else
                 Net = GlobalFunctions.LoadParameter(_Pold, "Calcul_de_besoin_Net", False)
                 If Net Then
-                    If GlobalFunctions.PolyMessage("Calculer le besoin Net ?", 4, 32, 64, Windows.Forms.MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Net = False
+                    If GlobalFunctions.PolyMessage("Calculer le besoin Net ?", "Polymorphe 2.0", Windows.Forms.MessageBoxButtons.YesNo, Windows.Forms.MessageBoxIcon.Question, Windows.Forms.MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.No Then Net = False
                 End If
             End If
             ' TYPE <> 'Système' is required: the system header is created with BLOQUE = 1 and

@@ -24,11 +24,12 @@ Public Class BesoinTests
     End Sub
 
     ''' <summary>
-    ''' Runs Act and closes the first message box shown while it runs, within 30 s (on any thread); gives its
-    ''' title. Mono may show a box asked for within a dialog once the dialog has returned: the events are
-    ''' then pumped, and such a box closed, for up to 3 s more and until no box is left open.
+    ''' Runs Act and closes the first message box shown while it runs, within 30 s (on any thread), or clicks
+    ''' its last button (No of Yes/No) when ClickLast; gives its title. Mono may show a box asked for within
+    ''' a dialog once the dialog has returned: the events are then pumped, and such a box closed, for up to
+    ''' 3 s more and until no box is left open.
     ''' </summary>
-    Private Function Answer(Act As Action) As String
+    Private Function Answer(Act As Action, Optional ClickLast As Boolean = False) As String
         Dim Title As String = Nothing
         Dim Done As Boolean = False
         Dim Watch As New Threading.Thread(Sub()
@@ -36,7 +37,9 @@ Public Class BesoinTests
                                                   Threading.Thread.Sleep(100)
                                                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox") AndAlso X.Visible).ToList
                                                       Title = F.Text
-                                                      F.BeginInvoke(Sub() F.Close())
+                                                      F.BeginInvoke(Sub()
+                                                                        If ClickLast Then F.Controls.OfType(Of Button).Last.PerformClick() Else F.Close()
+                                                                    End Sub)
                                                   Next
                                                   If Title IsNot Nothing OrElse Done Then Exit For
                                               Next
@@ -112,6 +115,19 @@ Public Class BesoinTests
         N.StartCalcul()
         N.ShowDialog()
         Same("1500 5", Rows("SELECT V.LONGUEUR, T.BESOIN_BRUT_SP / V.BESOIN_BRUT_SP FROM ET_GLOBAL E INNER JOIN LG_GLOBALE L ON L.ET_GLOBAL = E.ET_GLOBAL AND L.ARTICLE = 'PORTAIL' INNER JOIN BESOIN V ON V.LG_GLOBALE = L.LG_GLOBALE AND V.COMPOSANT = 'VANTAIL' INNER JOIN BESOIN T ON T.LG_GLOBALE = L.LG_GLOBALE AND T.COMPOSANT = 'TUBE' WHERE E.TYPE = 'OF Prévisionnel' AND E.CREATEUR = user_name()"), "leaves of 1500 mm, 5 m of tube each")
+    End Sub
+
+    Public Sub TheNetNeedQuestionCanBeDeclined()
+        P.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000009', 'Commande', 'BT9', 0);
+            INSERT INTO LG_GLOBALE (LG_GLOBALE, ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000019', 'b7e50000-0000-4000-8000-000000000009', 1, 'PORTAIL', 'MAG', 2);
+            UPDATE LG_GLOBALE_CONFIGURE SET VALEUR = '2000' WHERE LG_GLOBALE = 'b7e50000-0000-4000-8000-000000000019'")
+        P.SetParameter("Calcul_de_besoin_Net", "True")
+        Try
+            Same("Polymorphe 2.0", Answer(Sub() Explode("b7e50000-0000-4000-8000-000000000009"), ClickLast:=True))
+        Finally
+            P.SetParameter("Calcul_de_besoin_Net", Nothing)
+        End Try
+        Same("16.8 16.8", Rows("SELECT BESOIN_BRUT, BESOIN_NET FROM BESOIN WHERE ET_GLOBAL = 'b7e50000-0000-4000-8000-000000000009' AND COMPOSANT = 'TUBE'"), "declined: the net need is the gross one, the tube's stock is not taken")
     End Sub
 
     Public Sub AFunctionFormulaIsCompiledUnderItsOwnName()
