@@ -15,17 +15,18 @@ Public Class Gestion_Stock
 
         Dim CSV As String = _Pold.GetConfig("Gestion_Stock:Parametres Selection")
         If CSV <> "" Then
-            Dim S() As String = CSV.Split(","c)
+            ' OK doubles the quotes of each field; they are made single again here.
+            Dim S() As String = CSV.Replace("''", "'").Split(","c)
             ' Only eight fields are required. S(8) and S(9) are read inside Try blocks, so a
             ' string that lacks them leaves the localisation and net-requirements controls
             ' unchanged.
             If S.Length >= 8 Then
-                TxtTypeArticle.Text = S(0).Replace("''", "'")
-                TxtFamille.Text = S(1).Replace("''", "'")
-                TxtSousFamille.Text = S(2).Replace("''", "'")
-                TxtArticle.Text = S(3).Replace("''", "'")
-                TxtCommande.Text = S(4).Replace("''", "'")
-                TxtFournisseur.Text = S(5).Replace("''", "'")
+                TxtTypeArticle.Text = S(0)
+                TxtFamille.Text = S(1)
+                TxtSousFamille.Text = S(2)
+                TxtArticle.Text = S(3)
+                TxtCommande.Text = S(4)
+                TxtFournisseur.Text = S(5)
                 Try
                     Dtp.Value = Date.ParseExact(S(6), "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
                 Catch
@@ -39,7 +40,7 @@ Public Class Gestion_Stock
                 End Try
 
                 Try
-                    TxtLocalisation.Text = S(8).Replace("''", "'")
+                    TxtLocalisation.Text = S(8)
                 Catch
 
                 End Try
