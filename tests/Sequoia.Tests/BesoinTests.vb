@@ -23,42 +23,6 @@ Public Class BesoinTests
         B.ShowDialog()
     End Sub
 
-    ''' <summary>
-    ''' Runs Act and closes the first message box shown while it runs, within 30 s (on any thread), or clicks
-    ''' its last button (No of Yes/No) when ClickLast; gives its title. Mono may show a box asked for within
-    ''' a dialog once the dialog has returned: the events are then pumped, and such a box closed, for up to
-    ''' 3 s more and until no box is left open.
-    ''' </summary>
-    Private Function Answer(Act As Action, Optional ClickLast As Boolean = False) As String
-        Dim Title As String = Nothing
-        Dim Done As Boolean = False
-        Dim Watch As New Threading.Thread(Sub()
-                                              For i = 1 To 300
-                                                  Threading.Thread.Sleep(100)
-                                                  For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox") AndAlso X.Visible).ToList
-                                                      Title = F.Text
-                                                      F.BeginInvoke(Sub()
-                                                                        If ClickLast Then F.Controls.OfType(Of Button).Last.PerformClick() Else F.Close()
-                                                                    End Sub)
-                                                  Next
-                                                  If Title IsNot Nothing OrElse Done Then Exit For
-                                              Next
-                                          End Sub) With {.IsBackground = True}
-        Watch.Start()
-        Act()
-        Dim Late As Date = Now.AddSeconds(3), Last As Date = Now.AddSeconds(30)
-        While Now < Last AndAlso ((Title Is Nothing AndAlso Now < Late) OrElse Application.OpenForms.Cast(Of Form).Any(Function(X) X.GetType.Name.Contains("MessageBox")))
-            For Each F In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox") AndAlso X.Visible).ToList
-                If Title Is Nothing Then Title = F.Text
-                F.Close()
-            Next
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        End While
-        Done = True
-        Return Title
-    End Function
-
     Public Sub ThreeLevelsExplodeWithFormulasAndLoss()
         P.ExecuteQuery("INSERT INTO ET_GLOBAL (ET_GLOBAL, TYPE, REF_INTERNE, BLOQUE) VALUES ('b7e50000-0000-4000-8000-000000000001', 'Commande', 'BT1', 0);
             INSERT INTO LG_GLOBALE (LG_GLOBALE, ET_GLOBAL, LIGNE, ARTICLE, LOCALISATION, QUANTITE_U_STOCK) VALUES ('b7e50000-0000-4000-8000-000000000011', 'b7e50000-0000-4000-8000-000000000001', 1, 'PORTAIL', 'MAG', 2);
@@ -123,7 +87,7 @@ Public Class BesoinTests
             UPDATE LG_GLOBALE_CONFIGURE SET VALEUR = '2000' WHERE LG_GLOBALE = 'b7e50000-0000-4000-8000-000000000019'")
         P.SetParameter("Calcul_de_besoin_Net", "True")
         Try
-            Same("Polymorphe 2.0", Answer(Sub() Explode("b7e50000-0000-4000-8000-000000000009"), ClickLast:=True))
+            Same("Polymorphe 2.0", Answer(Sub() Explode("b7e50000-0000-4000-8000-000000000009"), Sub(F) F.Controls.OfType(Of Button).Last.PerformClick()))
         Finally
             P.SetParameter("Calcul_de_besoin_Net", Nothing)
         End Try

@@ -334,20 +334,7 @@ Public Class ReportTests
     ''' <summary>A row with neither path nor 2D code gives an image row without image, and no error box.</summary>
     Public Sub LoadImageTakesARowWithNoPathNorCode()
         If GlobalFunctions.StProgress Is Nothing Then GlobalFunctions.StProgress = New ToolStripProgressBar
-        Dim Shown = False, Done = False
-        Dim Watch As New Threading.Thread(Sub()
-                                              Do Until Done
-                                                  Threading.Thread.Sleep(100)
-                                                  For Each M In Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox")).ToList
-                                                      Shown = True
-                                                      M.BeginInvoke(Sub() M.Close())
-                                                  Next
-                                              Loop
-                                          End Sub) With {.IsBackground = True}
-        Watch.Start()
-        Call New Sequoia.Gutemberg().LoadImage("SELECT 'R30' AS ID, NULL AS CHEMIN, NULL AS CODE_BARRE_2D", Pold, New Polymorphes)
-        Done = True
-        Check(Not Shown, "an error box")
+        Same(Nothing, Answer(Sub() Call New Sequoia.Gutemberg().LoadImage("SELECT 'R30' AS ID, NULL AS CHEMIN, NULL AS CODE_BARRE_2D", Pold, New Polymorphes)), "an error box")
         Same(1, Pold.GetDataScalar("SELECT COUNT(*) FROM IMAGE WHERE ID = 'R30' AND IMAGE IS NULL"))
     End Sub
 

@@ -37,4 +37,40 @@ Public Module Runner
             Throw New Exception($"expected <{expected}> but was <{actual}> {message}")
         End If
     End Sub
+
+    ''' <summary>
+    ''' Runs Act and answers with Respond (by default, closes) the first message box shown while it runs, within
+    ''' 30 s (on any thread); gives its title (Nothing when none). Mono may show a box asked for within a dialog
+    ''' once the dialog has returned: the events are then pumped, and such a box answered, for up to 3 s more
+    ''' and until no box is left open.
+    ''' </summary>
+    Public Function Answer(Act As Action, Optional Respond As Action(Of Form) = Nothing) As String
+        If Respond Is Nothing Then Respond = Sub(F) F.Close()
+        Dim Boxes = Function() Application.OpenForms.Cast(Of Form).Where(Function(X) X.GetType.Name.Contains("MessageBox") AndAlso X.Visible).ToList
+        Dim Title As String = Nothing
+        Dim Done As Boolean = False
+        Dim Watch As New Threading.Thread(Sub()
+                                              For i = 1 To 300
+                                                  Threading.Thread.Sleep(100)
+                                                  For Each F In Boxes()
+                                                      Title = F.Text
+                                                      F.BeginInvoke(Sub() Respond(F))
+                                                  Next
+                                                  If Title IsNot Nothing OrElse Done Then Exit For
+                                              Next
+                                          End Sub) With {.IsBackground = True}
+        Watch.Start()
+        Act()
+        Dim Late As Date = Now.AddSeconds(3), Last As Date = Now.AddSeconds(30)
+        While Now < Last AndAlso ((Title Is Nothing AndAlso Now < Late) OrElse Application.OpenForms.Cast(Of Form).Any(Function(X) X.GetType.Name.Contains("MessageBox")))
+            For Each F In Boxes()
+                If Title Is Nothing Then Title = F.Text
+                Respond(F)
+            Next
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Done = True
+        Return Title
+    End Function
 End Module

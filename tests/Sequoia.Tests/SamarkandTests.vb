@@ -35,7 +35,9 @@ Public Class SamarkandTests
         Return Condition()
     End Function
 
-    ''' <summary>Runs Act, answering R to the first message box it shows; gives that box's title (Nothing when none).</summary>
+    ''' <summary>Runs Act, answering R to the first message box it shows; gives that box's title (Nothing when none).
+    ''' Unlike Runner.Answer, it pumps no events once Act has returned: with them pumped, the
+    ''' grid's next edit in these tests shows no box.</summary>
     Private Shared Function Answer(R As DialogResult, Act As Action) As String
         Dim Title As String = Nothing, Done As Boolean
         Dim Watch As New Threading.Thread(Sub()
